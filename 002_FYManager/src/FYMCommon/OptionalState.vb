@@ -1,0 +1,9 @@
+Namespace FYMCommon
+Friend Enum OptionalState
+    ''' <summary>
+    ''' Some is 0, so a default-initialised state reads as Some rather than None.
+    ''' </summary>
+    Some
+    None
+End Enum
+End Namespace
