@@ -5,5 +5,8 @@ Friend Enum OptionalState
     ''' </summary>
     Some
     None
+    ' The callers' names for Some.
+    Present = Some
+    HasValue = Some
 End Enum
 End Namespace

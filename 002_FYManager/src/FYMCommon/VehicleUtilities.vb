@@ -11,6 +11,7 @@ Public Module VehicleUtilities
 
     Public Enum ArticType
         Unarticulated
+        None = Unarticulated
 
         'Helix containsone of each type for the purposes of animation. Vehicles with a typegroup of "5" have a
         'unit count of 5. Ride carfiles ("Helix_1A_GS3.car") use "_A" instead of "_1of5A".

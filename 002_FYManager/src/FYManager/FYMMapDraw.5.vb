@@ -58,7 +58,7 @@ Partial Public Class fymmapdraw
         F.boldumpsound = True
 
         Dim trnstring, holdstring As String
-        Me.F.activemaptime = 0
+        F.activemaptime = 0
 
         'Read the first line
         holdstring = rdstring.Dequeue()
@@ -366,6 +366,7 @@ Partial Public Class fymmapdraw
                     currentVehicle.Name = carname
                     currentVehicle.ID = Vehicle.nextVehicleID
                     Me.Vehicles(currentVehicle.ID) = currentVehicle
+                    AddHandler currentVehicle.ActivityOccurred, AddressOf HandleVehicleActivityOccurred
 
                     currentVehicle.ParseTypeIDLine(rdstring.Dequeue())
 

@@ -16,8 +16,7 @@ Partial Public Class fymmapdraw
     'Texture size
 
     'These coordinates are for the 4 possible scroll positions in the map editor form
-    Private TTtrack() As Integer, ttangle() As Single, ittx1() As Single, itty1() As Single,
-        ittx2() As Single, itty2() As Single, ittltrk() As Integer
+    Private TTtrack() As Integer
 
     ''' <summary>
     ''' Saves the current train list state to the .wag file, and creates a backup.

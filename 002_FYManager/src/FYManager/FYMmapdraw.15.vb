@@ -14,7 +14,6 @@ Partial Public Class fymmapdraw
 
     ' Position of the control panel on the form
 
-    Const rSettingToSliderFactor As Single = 6.75
 
     ' Turntable variables
 

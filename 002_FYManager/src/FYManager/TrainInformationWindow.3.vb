@@ -7,7 +7,7 @@ Namespace FYManager
 Partial Public Class TrainInformationWindow
     Inherits System.Windows.Forms.Form
 
-    Public Sub New(ByVal F_FYMMapDraw As FYMMapDraw.fymmapdraw)
+    Public Sub New(ByVal F_FYMMapDraw As fymmapdraw)
         ' This call is required by the designer.
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.

@@ -4,8 +4,6 @@ Namespace FYManager
 Partial Public Class fymmapdraw
     Inherits FYMCommon.GameViewForm
 
-    Private Const FLASH_FEATURES_HALF_CYCLE As Single = 0.3
-    Private Const ROTATION_SNAP As Single = 0.01
     Private Const CONTROL_PANEL_WIDTH As Integer = 64
 
     Private Function CalcTrainDynamics(ByVal trn As FYMCommon.Train, Optional ByVal isTargetSpeedMode As Boolean = True, Optional ByVal isTargetSpeedHigher As Boolean = False, Optional ByVal forceBrake As Boolean = False) As Single

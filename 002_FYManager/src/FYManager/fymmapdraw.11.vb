@@ -12,7 +12,6 @@ Partial Public Class fymmapdraw
 #End Region
 #Region "Scrolling Variables"
 
-    Private Const CONTROL_PANEL_WIDTH As Int32 = 64
 #End Region
 
 #Region "HUD Components"
@@ -27,7 +26,6 @@ Partial Public Class fymmapdraw
 #Region "Switched Route Variables"
 #End Region
     
-    Public Property SelectedTrain As Train
 
 #Region "Temporary Variables"
 #End Region

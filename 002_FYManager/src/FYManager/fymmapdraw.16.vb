@@ -508,7 +508,7 @@ Partial Public Class fymmapdraw
                         ' is recorded with its current IsNormal setting.
                         If isSwitchedRoadRecordingActive And rteRecSelectedSwitchID > -1 Then
                             'we add a new switch ID to the existing switched road request being recorded
-                            Dim sw As Switch = switches(rteRecSelectedSwitchID)
+                            Dim sw As FYMCommon.Switch = switches(rteRecSelectedSwitchID)
                             routeRecordCurrentRoute.AddOrEditSwitchEntry(rteRecSelectedSwitchID, sw.IsNormal)
                             switchesSetBySwitchedRoad.Add(rteRecSelectedSwitchID)
                             rteRecSelectedSwitchID = -1

@@ -119,6 +119,7 @@ Partial Public Class fymmapdraw
             Dim mimMapID As MapID
             For Each trainVehicle As Vehicle In newTrain
                 Vehicles(trainVehicle.ID) = trainVehicle
+                AddHandler trainVehicle.ActivityOccurred, AddressOf HandleVehicleActivityOccurred
                 Dim isForHere As Boolean
                 For Each activity As ITimedActivity In trainVehicle.OngoingTimedActivities
                     RegisterTimedActivity(activity)

@@ -13,8 +13,8 @@ Partial Public Class fymmapdraw
     Dim etm As Hashtable
     Dim trainVehs As Hashtable
 
-    Dim trackSections As New Dictionary(Of Integer, FYMCommon.TrackSection)
-    Dim mapExits As New Dictionary(Of Integer, FYMCommon.MapExit)        ' Holds the exits on and off this map.
+    Friend trackSections As New Dictionary(Of Integer, FYMCommon.TrackSection)
+    Friend mapExits As New Dictionary(Of Integer, FYMCommon.MapExit)        ' Holds the exits on and off this map.
 
     Dim trackLabels As New List(Of FYMCommon.TrackLabel)
 
@@ -86,7 +86,7 @@ Partial Public Class fymmapdraw
 
 
     Dim intermodalCranes As New List(Of FYMCommon.IntermodalCrane)
-    Dim iviewerr As Integer = 0
+    Friend iviewerr As Integer = 0
 
     Dim bolfirsttime As Boolean = True
     Dim bolChatdrag As Boolean = False
@@ -103,7 +103,7 @@ Partial Public Class fymmapdraw
     Dim locoflash As Single = 0
     Dim chatflash As Single = 3
 
-    Dim bolrunlocal As Boolean = False
+    Friend bolrunlocal As Boolean = False
 
     Dim rflashtime As Single = 1.5
     Dim strchars() As String = New String() {"a", "b", "c", "d", "e", "f"}
@@ -113,7 +113,7 @@ Partial Public Class fymmapdraw
 
 #Region " Death Boards "
 
-    Dim boldatakeep As Boolean = False
+    Friend boldatakeep As Boolean = False
 
 #End Region
 
@@ -127,7 +127,7 @@ Partial Public Class fymmapdraw
 
     Dim fpsTimer As Double = 0
 
-    Dim mapNumHumps As Integer = 0
+    Friend mapNumHumps As Integer = 0
 
 #End Region
 
@@ -148,7 +148,7 @@ Partial Public Class fymmapdraw
 
     Dim boltraininfo As Boolean = False     'train info active (not used other than to block Z)
 
-    Dim bolallowcreate As Boolean = False
+    Friend bolallowcreate As Boolean = False
 
     Public MIMPolygons As New List(Of FYMCommon.MIMPolygon)
 
@@ -181,18 +181,18 @@ Partial Public Class fymmapdraw
 
     Dim isSwitchedRoadRecordingActive As Boolean = False
 
-    Dim switchedRoadEntries As New Dictionary(Of Integer, SwitchedRoad)
+    Friend switchedRoadEntries As New Dictionary(Of Integer, SwitchedRoad)
 
-    Dim selectedSwitchedRoadID As Integer = 0
-    Dim displayedSwitchedRoadID As Integer = 0
+    Friend selectedSwitchedRoadID As Integer = 0
+    Friend displayedSwitchedRoadID As Integer = 0
 
-    Dim haveDefinedSwitchedRoads As Boolean = False
-    Dim bolsetrou As Boolean = False
-    Dim bolviewrou As Boolean = False
+    Friend haveDefinedSwitchedRoads As Boolean = False
+    Friend bolsetrou As Boolean = False
+    Friend bolviewrou As Boolean = False
 
-    Dim editedSwitchedRoad As Integer = -1
+    Friend editedSwitchedRoad As Integer = -1
 
-    Dim bolunithide As Boolean = False
+    Friend bolunithide As Boolean = False
 
     Private switchesSetBySwitchedRoad As New List(Of Integer)
 
@@ -200,20 +200,20 @@ Partial Public Class fymmapdraw
 
     Public isSwitchedRoadFormOpen As Boolean = False
 
-    Dim createNewSwitchedRoad As Boolean = False
-    Dim promptForNewSwitchedRoad As Boolean = False
+    Friend createNewSwitchedRoad As Boolean = False
+    Friend promptForNewSwitchedRoad As Boolean = False
 
 
     Dim bolstop As Boolean = False
 
 
-    Dim sidingToDisplay As Integer = 0
+    Friend sidingToDisplay As Integer = 0
     Dim exitToDisplay As Integer = 0
 
 
-    Dim bolShowSpecificSorts As Boolean = False
+    Friend bolShowSpecificSorts As Boolean = False
 
-    Dim bolminishowsort As Boolean = False
+    Friend bolminishowsort As Boolean = False
 
     Dim isMapUnloadMismatched As Boolean = False
 
@@ -231,15 +231,15 @@ Partial Public Class fymmapdraw
     Dim iSidingTrackSectionIDArray_2 As New List(Of Integer)
 
 
-    Dim defaultCarLoads As New Dictionary(Of Tuple(Of Integer, Integer), FYMCommon.CarLoad)
+    Friend defaultCarLoads As New Dictionary(Of Tuple(Of Integer, Integer), FYMCommon.CarLoad)
 
     ' *** Temp variables used when reading inboundTrainFilename file ***
     ''' Temporarily holds the siding numbers for the tracksections.
-    Dim tsSidingNumbers As New Dictionary(Of FYMCommon.TrackSection, Integer)
+    Friend tsSidingNumbers As New Dictionary(Of FYMCommon.TrackSection, Integer)
 
     Dim rdefault As Single = 20
 
-    Dim bolsavecomm As Boolean = False
+    Friend bolsavecomm As Boolean = False
 
     Dim bolnoside As Boolean = False
 
@@ -304,13 +304,13 @@ Partial Public Class fymmapdraw
 
     Dim _isGamePausedManually As Boolean = False
 
-    Private enableTutorial As Boolean = False
+    Friend enableTutorial As Boolean = False
 
 #End Region
 
     Dim Vehicles As New Dictionary(Of Integer, FYMCommon.Vehicle)
 
-    Dim Trains As New Dictionary(Of Integer, FYMCommon.Train)
+    Friend Trains As New Dictionary(Of Integer, FYMCommon.Train)
     Dim TrainsToProcessThisFrame As New Queue(Of FYMCommon.Train)
     Dim TrainsToRemoveThisFrame As New List(Of FYMCommon.Train)
 

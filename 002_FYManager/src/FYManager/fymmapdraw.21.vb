@@ -821,7 +821,7 @@ Partial Public Class fymmapdraw
     ''' <summary>
     ''' Each origin value is its destination value plus 10: 2 and 12, 3 and 13, 6 and 16.
     ''' </summary>
-    Private Enum MapFilterMode As Integer
+    Public Enum MapFilterMode As Integer
         CarType = 1
         DestinationState = 2
         OriginState = 12

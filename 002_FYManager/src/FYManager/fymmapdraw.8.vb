@@ -1416,7 +1416,7 @@ Partial Public Class fymmapdraw
                 If (F.ReturnedTrainExitData.ExitCode = TrainExitCode.RideToNextMap) Then
                     Me.boldatakeep = False
                 End If
-                Me.DoExit(Me.F.ReturnedTrainExitData)
+                Me.DoExit(F.ReturnedTrainExitData)
                 F.ReturnedTrainExitData = Nothing
                 Me.TrainToExit = Nothing
                 Exit For

@@ -780,7 +780,7 @@ Partial Public Class fymmapdraw
 
         If saveTrainToFile Then
             ' The train is saved before its vehicles are cleared below.
-            SaveTrainToFile(trn, saveAsTR1, trainExitData)
+            Me.SaveTrainToFile(trn, saveAsTR1, trainExitData)
         End If
 
         boltrainin = False

@@ -459,8 +459,6 @@ Partial Public Class fymmapdraw
     Private sortDisplayManager As SortDisplayManager
     Private Const SortFilterNumFramesToSplitProcessing = 5
 
-    Public Property JumpViewToIncomingTrain As Boolean
-    Public Property SelectIncomingTrain As Boolean
 
 #End Region
 
@@ -629,7 +627,7 @@ Partial Public Class fymmapdraw
     ''' is ignored, and only the username, text and colour are passed on.
     ''' </summary>
     Public Shared Sub ReceiveAMessage(ByVal sender As Object, ByVal messageInfo As FYMChat.ChatClient.ChatMessageInfo)
-        Call storeMessages(messageInfo.username, messageInfo.message, messageInfo.messageColor)
+        Call mapclass.storeMessages(messageInfo.username, messageInfo.message, messageInfo.messageColor)
     End Sub
 
     ''' <summary>
@@ -638,7 +636,7 @@ Partial Public Class fymmapdraw
     ''' </summary>
     Public Shared Sub ReceiveUserLoggedOn(ByVal sender As Object, ByVal username As String)
         If GameData.Options.BooleanOption("ShowLoginPopup") Then
-            NotifyUserLoggedOn(username, strjuston, boljuston, r_juston)
+            mapclass.NotifyUserLoggedOn(username, strjuston, boljuston, r_juston)
         End If
     End Sub
 
