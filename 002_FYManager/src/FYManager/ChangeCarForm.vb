@@ -9,7 +9,7 @@ Public Class ChangeCarForm
         icar = New List(Of Integer)
         Dim ct As CarType
         ' icar holds each listed type's key at its list row's index, read back on OK.
-        For Each ict In GameData.CarTypes.Keys
+        For Each ict As Integer In GameData.CarTypes.Keys
             ct = GameData.CarTypes(ict)
             If ct.IsPassengerOrFreightCar = False Then Continue For
             If ct.BitMask > 1L And ct.Name <> "IM Crane" Then

@@ -128,7 +128,7 @@ Public Class CustomRailServiceApplyForm
         Lstv1.Items.Clear()
         Dim LVI As ListViewItem
         Dim lvit As New List(Of ListViewItem)
-        Dim xdest As Integer, xmap As Map
+        Dim xdest As Integer, xmap As MapData
         Dim nColor As Color
         Dim xc As Integer = CInt(TrainInformationWindow.crsCarType.TypeID - 1)
         For XX As Integer = 0 To iynl(xc) - 1

@@ -39,7 +39,7 @@ Public Class MapListForm
                 icount = icount + 1
             ElseIf ifilter = 1 Then
                 'Show Not Downloaded
-                If mapInfo.IsParentOrChild <> TrainsMapPart.None Then Continue For
+                If mapInfo.IsParentOrChild <> ParentChildState.Parent Then Continue For
                 ' A map qualifies if any one of its yrd, jpg or his files is missing. Parent and
                 ' child map parts are never listed here.
                 If (File.Exists((F.GameDataPaths.GetYardDataFilepath(mapInfo.ID, "yrd"))) = False) Or _

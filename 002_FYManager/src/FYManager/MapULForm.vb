@@ -19,7 +19,7 @@ Public Class MapULForm
         Dim curMap As FYMCommon.MapData = FYMCommon.GameData.Maps(FYMCommon.GameData.MapIndexToID(MapsAndTrainsWindow.imapinfo))
         Dim parentMap As FYMCommon.MapData = FYMCommon.GameData.Maps(curMap.ParentOrOwnID)
         ' Yard files are keyed by ParentOrOwnID, so a child map reads its parent's file.
-        strYardPath = GameDataPaths.GetYardDataFilepath(curMap.ParentOrOwnID, "yrd")
+        strYardPath = F.GameDataPaths.GetYardDataFilepath(curMap.ParentOrOwnID, "yrd")
 
         If Not IO.File.Exists(strYardPath) Then
             Dim NoData As New ErrorText

@@ -35,7 +35,7 @@ Public Class SetCarMarksForm
 
     Private Sub LoadFileButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadFileButton.Click
 
-        OpenFD.InitialDirectory = GameDataPaths.CarMarksDirPath
+        OpenFD.InitialDirectory = F.GameDataPaths.CarMarksDirPath
         OpenFD.Title = "Open Car Marks file"
         OpenFD.Filter = "Car Mark Files (*.CMF)|*.CMF"
 
@@ -150,7 +150,7 @@ Public Class SetCarMarksForm
 
         ApplyButton.Enabled = False
 
-        strfilename = Path.Combine(GameDataPaths.CarMarksDirPath,
+        strfilename = Path.Combine(F.GameDataPaths.CarMarksDirPath,
                                    defaultcarfiles(CInt(TrainInformationWindow.carRenumberType.ParentTypeID)))
         LoadCMFData()
 

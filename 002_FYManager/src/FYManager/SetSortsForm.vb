@@ -355,7 +355,7 @@ Public Class SetSortsForm
                     If sidingValue = 0 Then
                         sidingName = "Any Siding"
                     Else
-                        For Each data In yardMap.SidingData
+                        For Each data As SidingData In yardMap.SidingData
                             If data.Number = sidingValue Then
                                 foundSiding = data
                                 Exit For

@@ -15,7 +15,7 @@ Module TrainFileZip
         If Path.IsPathRooted(fileNameOrPath) Then
             filepath = fileNameOrPath
         Else
-            filepath = GameDataPaths.GetTrainFilepath(fileNameOrPath)
+            filepath = F.GameDataPaths.GetTrainFilepath(fileNameOrPath)
         End If
         If Not File.Exists(filepath) Then
             Return False
@@ -69,7 +69,7 @@ Module TrainFileZip
         If Path.IsPathRooted(fileNameOrPath) Then
             filepath = fileNameOrPath
         Else
-            filepath = GameDataPaths.GetTrainFilepath(fileNameOrPath)
+            filepath = F.GameDataPaths.GetTrainFilepath(fileNameOrPath)
         End If
         If Not File.Exists(filepath) Then
             Return False

@@ -285,7 +285,7 @@ Public Class YMControlForm
         ' The flag picks the request kind. For example, user "bob" applying for map 42 gives
         ' "YMREQUEST_BOB_42.app".
         Dim file As String = String.Format("YMREQUEST_{0}_{1}.{2}", FYMCommon.GameData.Options.Option("Username").ToUpper, objMap.ID, strShortFlag)
-        Dim filepath As String = IO.Path.Combine(GameDataPaths.UserDataDirPath, file)
+        Dim filepath As String = IO.Path.Combine(F.GameDataPaths.UserDataDirPath, file)
 
         ' The body has five CRLF-separated lines: request text, map, username, machine name, and
         ' Windows user name.
@@ -308,7 +308,7 @@ Public Class YMControlForm
         Me.Cursor = Cursors.WaitCursor
 
         ' This blocks until the upload reports success. The wait cursor covers that time.
-        Dim success As Boolean = fileTransferManager.UploadSingleFileTask(filepath, serverMessagesDir & "/" & file, False).success
+        Dim success As Boolean = F.fileTransferManager.UploadSingleFileTask(filepath, serverMessagesDir & "/" & file, False).success
 
         Me.Cursor = Cursors.Arrow
 
