@@ -65,9 +65,12 @@ Partial Public Class GameData
         Return AllMaps(index).ID
     End Function
 
+    ''' <summary>
+    ''' The railroads by name, without railroad 0 ("no railroad", which ReadYMRRFile adds).
+    ''' </summary>
     Public Shared ReadOnly Property RailroadsSorted As List(Of Railroad)
         Get
-            Return Railroads.Values.OrderBy(Function(rr) rr.Name).ToList()
+            Return Railroads.Values.Where(Function(rr) rr.ID <> 0).OrderBy(Function(rr) rr.Name).ToList()
         End Get
     End Property
 
