@@ -1,0 +1,24 @@
+Imports System.Windows.Forms
+Imports FYMCommon
+Imports FYManager
+
+<Collection("GameData")>
+Public Class MapOpenCloseTests
+    <Fact>
+    Public Sub OpeningWritesTheYardsFilesAndClosingSavesTheWag()
+        StartUp()
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 5)
+        Assert.Equal(1003, CInt(F.currentOpenMapID))
+        ' The hump and sort files of a yard without a hump, and the image tiles.
+        For Each extension As String In {"swt", "set", "nam", "hcf"}
+            Assert.True(File.Exists(F.GameDataPaths.GetYardDataFilepath(1003, extension)), extension)
+        Next
+        Assert.NotEmpty(Directory.GetFiles(F.GameDataPaths.GetYardTextureDirFilepath(1003), "1003-NB*.jpg"))
+
+        map.Close()
+        Assert.True(F.currentOpenMapID.IsNull)
+        Assert.True(File.Exists(F.GameDataPaths.GetYardDataFilepath(1003, "wag")))
+        Assert.False(MapsAndTrainsWindow.runner)
+    End Sub
+End Class
