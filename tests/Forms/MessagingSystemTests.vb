@@ -1,0 +1,25 @@
+Imports FYMCommon
+Imports FYManager
+
+' In-game mail through the local FTP server's /BigErnie folder, as MessagingSystemForm sends and
+' fetches it.
+<Collection("GameData")>
+Public Class MessagingSystemTests
+    <Fact>
+    Public Sub SentMailIsFetchedOnceByItsRecipientAndReadBack()
+        Dim recipient As String = "Mail" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        StartUp("Sender")
+        F.isOfflineMode = False
+        F.fileTransferManager = New FileTransferManager(F.logger)
+        Assert.True(MessagingSystemForm.SendMessage(recipient, "Hump", "Two cuts for track 3"))
+
+        StartUp(recipient)
+        F.isOfflineMode = False
+        F.fileTransferManager = New FileTransferManager(F.logger)
+        Assert.Equal(1, MessagingSystemForm.FetchNewMessages())
+        Dim message As InGameMessages.MessageData = MessagingSystemForm.ReadMessages().Single()
+        Assert.Equal({"Sender", "Hump", "Two cuts for track 3"}, {message.sender, message.subject, message.messageText})
+        ' Fetching moves the mail off the server.
+        Assert.Equal(0, MessagingSystemForm.FetchNewMessages())
+    End Sub
+End Class
