@@ -42,6 +42,8 @@ Public Module MapWindowHarness
         For Each map As MapData In GameData.AllMaps
             If map.Railroad Is Nothing Then map.Railroad = GameData.Railroads(7)
         Next
+        GameData.Railroads(7).IsMapOwningRailroad = True
+        GameData.MapOwningRailroadsSorted = GameData.RailroadsSorted.Where(Function(rr) rr.IsMapOwningRailroad).ToList()
         F.SetupIMAutorackRoadrailerMaps()
         F.connMapTitles.Clear()
         F.connMapTitles.AddRange({"Illinois", "Indiana", "Ohio"})
@@ -55,6 +57,9 @@ Public Module MapWindowHarness
         F.StrYMaster(3) = player
         F.StrYMaster(4) = player
         F.versionString = "V1.0.0"
+        F.currentVersion = New Version(1, 0, 0)
+        F.carBlockColors = {Drawing.Color.Empty, Drawing.Color.Red, Drawing.Color.Orange, Drawing.Color.Yellow, Drawing.Color.LimeGreen, Drawing.Color.Cyan,
+                            Drawing.Color.DodgerBlue, Drawing.Color.Violet, Drawing.Color.Pink, Drawing.Color.Tan, Drawing.Color.Silver}
         F.bolnewbie = False
         F.isOfflineMode = True
         F.ilogon = ((DateTime.Now.Year - 2017) * 365) + DateTime.Now.DayOfYear

@@ -224,7 +224,7 @@ Partial Public Class fymmapdraw
                             End If
                         Next
                         HotboxSetupForm.buildvoicestring(voiceFile, exitID, newTrain.NumVehicles, damagedPosition, voiceResult, F.iambient, CInt(newTrain.Speed), newTrain.Length, False)
-                        If Not (voiceResult = 1) Then PlaySound("dieselhorn")
+                        If Not (voiceResult = 1) Then PlaySound("dieselhorn") Else PlaySound(Nothing)
                     Else
                         PlaySound("dieselhorn")
                     End If

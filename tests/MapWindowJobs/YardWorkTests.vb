@@ -1,0 +1,299 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports FYMCommon
+Imports FYManager
+
+' Yard work on the map window: sorts and the hump, switched roads, view slots, notes, lists,
+' detector voice lines and chat, each through the window's own keys, clicks and frames.
+<Collection("GameData")>
+Public Class YardWorkTests
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
+
+    Private Shared Function Field(map As fymmapdraw, name As String) As Object
+        Return GetType(fymmapdraw).GetField(name, Flags).GetValue(map)
+    End Function
+
+    Private Shared Function Find(Of T As Control)(form As Form, name As String) As T
+        Return DirectCast(form.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>
+    ''' Where a point of the yard is on the screen (the view unrotated, as it opens).
+    ''' </summary>
+    Private Shared Function ScreenPoint(map As fymmapdraw, x As Single, y As Single) As Point
+        Return New Point(CInt(x - CInt(Field(map, "lefthook")) + GameViewForm.DrawWidth / 2),
+                         CInt(y - CInt(Field(map, "tophook")) + GameViewForm.DrawHeight / 2))
+    End Function
+
+    ''' <summary>
+    ''' A click on a control panel button, the panel moved home first (F9); y is the button's
+    ''' offset down the panel.
+    ''' </summary>
+    Private Shared Sub ClickPanel(map As fymmapdraw, y As Integer)
+        PressKey(map, Keys.F9)
+        RunFrames(map, 1)
+        ClickAt(map, 5 + 20, 5 + y)
+    End Sub
+
+    <Fact>
+    Public Sub YardNotesAreWrittenToTheYntFileWhenTheMapCloses()
+        StartUp()
+        Dim map As fymmapdraw = OpenMap(1003)
+        PressKey(map, Keys.Control Or Keys.N)
+        Dim notes As YardNotesForm = Application.OpenForms.OfType(Of YardNotesForm)().Single()
+        Find(Of TextBox)(notes, "NotesTextBox").Text = "Grain empties on 1"
+        Find(Of Button)(notes, "SaveButton").PerformClick()
+        map.Close()
+        Assert.Equal("Grain empties on 1", File.ReadAllText(Path.Combine(F.GameDataPaths.YardsNotesDirPath, "1003.ynt")).Trim())
+    End Sub
+
+    <Fact>
+    Public Sub ViewSlotsStoreTheViewAndThePanelReturnsToIt()
+        StartUp()
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 1)
+        Dim home As Integer = CInt(Field(map, "lefthook"))
+        PressKey(map, Keys.F1)
+        PressKey(map, Keys.Right)
+        Dim moved As Integer = CInt(Field(map, "lefthook"))
+        Assert.NotEqual(home, moved)
+        PressKey(map, Keys.Control Or Keys.D6)
+        ClickPanel(map, 310)
+        Assert.Equal(home, CInt(Field(map, "lefthook")))
+        ' Ctrl held turns the panel's view buttons to the slots Ctrl+5..8 store.
+        RunFrames(map, 30)
+        PressKey(map, Keys.Control Or Keys.ControlKey)
+        ClickAt(map, 5 + 40, 5 + 310)
+        Assert.Equal(moved, CInt(Field(map, "lefthook")))
+        map.Close()
+    End Sub
+    <Fact>
+    Public Sub SidingListShowsTheSidingsAndGoesToOne()
+        StartUp()
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 1)
+        PressKey(map, Keys.M)
+        Dim list As SidingListForm = Application.OpenForms.OfType(Of SidingListForm)().Single()
+        Dim rows = Find(Of ListView)(list, "LoadUnloadSidingListView").Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(si) si.Text))).ToList()
+        Assert.Contains("Covered Hopper|1: |", rows)
+        Assert.Contains("Boxcar|2: |2: ", rows)
+        ' Picking siding 2 brings the view to it (section 6, 600..900 x 200) on the next frame.
+        Find(Of ComboBox)(list, "GotoSidingComboBox").SelectedItem = 2
+        RunFrames(map, 1)
+        Assert.Equal({750, 200}, {CInt(Field(map, "lefthook")), CInt(Field(map, "tophook"))})
+        map.Close()
+    End Sub
+
+    <Fact>
+    Public Sub IntermodalFiltersAreWrittenToTheIcfFile()
+        StartUp()
+        Dim map As fymmapdraw = OpenMap(1004)
+        RunFrames(map, 1)
+        WhenShown(Of SortColorPicker)(Sub(picker)
+                                           Find(Of NumericUpDown)(picker, "RedNumericUpDown").Value = 10
+                                           Find(Of NumericUpDown)(picker, "GreenNumericUpDown").Value = 20
+                                           Find(Of NumericUpDown)(picker, "BlueNumericUpDown").Value = 30
+                                           Find(Of Button)(picker, "OKButton").PerformClick()
+                                       End Sub)
+        WhenShown(Of SetIMFiltersForm)(Sub(form)
+                                            Find(Of ListView)(form, "SortDataListView").Items("1004").Selected = True
+                                            Find(Of TextBox)(form, "TrainNameTextBox").Text = "Z-EAST"
+                                            Find(Of Button)(form, "ColorButton").PerformClick()
+                                            Find(Of Button)(form, "OKButton").PerformClick()
+                                        End Sub)
+        PressKey(map, Keys.Shift Or Keys.I)
+        Assert.Contains("1004:10:20:30:Z-EAST:Text to go here", File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1004, "icf")))
+        map.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DefaultLoadsAreWrittenToTheStcFile()
+        StartUp()
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 1)
+        WhenShown(Of SetDefaultLoadsForm)(Sub(form)
+                                               ' Siding 1 loads covered hoppers; its loads are <None> and Grain.
+                                               Assert.Equal({"Covered Hopper"}, Find(Of ListBox)(form, "CarTypeListBox").Items.Cast(Of String)())
+                                               Dim loads As ListBox = Find(Of ListBox)(form, "AvailableLoadsListBox")
+                                               loads.SelectedItem = "Grain"
+                                               GetType(Control).GetMethod("OnDoubleClick", Flags).Invoke(loads, {EventArgs.Empty})
+                                               Find(Of Button)(form, "SaveButton").PerformClick()
+                                           End Sub)
+        PressKey(map, Keys.Alt Or Keys.M)
+        Assert.Equal({"V2", "1:7:1"}, File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "stc")))
+        map.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ARecordedSwitchedRoadIsSavedToTheRouFile()
+        StartUp()
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 1)
+        WhenShown(Of CreateSwitchedRoadForm)(Sub(form)
+                                                  Find(Of TextBox)(form, "FromTextBox").Text = "Main"
+                                                  Find(Of TextBox)(form, "ToTextBox").Text = "Grain"
+                                                  Find(Of Button)(form, "OKButton").PerformClick()
+                                              End Sub)
+        PressKey(map, Keys.Alt Or Keys.R)
+        RunFrames(map, 1)
+        Dim switches = DirectCast(Field(map, "switches"), Dictionary(Of Integer, Switch))
+        Dim sw As Switch = switches.Values.Single()
+        Dim lever As Point = ScreenPoint(map, sw.leverX1, sw.leverY1)
+        ClickAt(map, lever.X, lever.Y)
+        ' The click throws the switch to reverse while recording; A adds it, S saves the road.
+        PressKey(map, Keys.A)
+        PressKey(map, Keys.S)
+        Assert.Equal({"Switched Roads V1.1", "1", "Main:Grain:1:" & sw.switchID & ":1"}, File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "rou")))
+        ' Saving puts the switches back as they were; the road set from the control panel's
+        ' form lines the switch again.
+        Assert.True(sw.IsNormal)
+        WhenShown(Of SwitchedRoadForm)(Sub(form)
+                                            Find(Of ListView)(form, "DefinedRoadsListView").Items(1).Selected = True
+                                            Find(Of Button)(form, "SetButton").PerformClick()
+                                        End Sub)
+        RunFrames(map, 30)
+        ClickPanel(map, 240)
+        Application.DoEvents()
+        Threading.Thread.Sleep(300)
+        Application.DoEvents()
+        RunFrames(map, 1)
+        Assert.False(sw.IsNormal)
+        map.Close()
+    End Sub
+    ''' <summary>
+    ''' Map 1003 open with the shipped inbound train entered through Ctrl+Z.
+    ''' </summary>
+    Private Shared Function OpenWithInbound() As fymmapdraw
+        Const trainFile As String = "Y1003-01E01F003C0-001-Dispatcher.trn"
+        File.Copy(Path.Combine(ServerDir, "Trains", trainFile), Path.Combine(F.GameDataPaths.TrainsDirPath, trainFile))
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 2)
+        WhenShown(Of InboundTrainsForm)(Sub(form) Find(Of Button)(form, "RunButton").PerformClick())
+        PressKey(map, Keys.Control Or Keys.Z)
+        Return map
+    End Function
+
+    <Fact>
+    Public Sub InMapListSelectsATrain()
+        StartUp()
+        Dim map As fymmapdraw = OpenWithInbound()
+        Dim arrived As Train = map.SelectedTrain
+        WhenShown(Of InMapListForm)(Sub(form)
+                                         Dim rows As ListView = Find(Of ListView)(form, "TrainsListView")
+                                         Assert.Equal({"Q-LAKEPT-15", "1", "3", "25 mph"}, rows.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(si) si.Text))
+                                         rows.Items(0).Selected = True
+                                         Find(Of Button)(form, "SelectButton").PerformClick()
+                                     End Sub)
+        ClickPanel(map, 460)
+        Assert.Same(arrived, map.SelectedTrain)
+        map.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DetectorCallsOutTheArrivingTrain()
+        StartUp()
+        GameData.Options.SetOption("EnableRRSounds", True)
+        File.WriteAllLines(Path.Combine(F.GameDataPaths.YardsDirPath, "1003det3.txt"), {F.hbversion, "1:BNSF:1:0:1:0:1"})
+        F.strdetector = Nothing
+        F.bolitsfinished = False
+        Dim map As fymmapdraw = OpenWithInbound()
+        ' Exit 1, BNSF, no defect, repeat, 12 axles, speed 25 mph, safety line.
+        Assert.Equal("*:1:B:N:S:F:0:1:1:2:*:*:*:*:*:2:5:*:*:*:*:1", F.strdetector)
+        Dim until As DateTime = DateTime.Now.AddSeconds(5)
+        While Not F.bolitsfinished AndAlso DateTime.Now < until
+            Threading.Thread.Sleep(50)
+        End While
+        Assert.True(F.bolitsfinished)
+        map.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ChatLineTypedOnTheMapIsSentAndShown()
+        StartUp()
+        Dim nick As String = "yw" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        F.chatClient = New FYMChat.ChatClient("chatserver.example", "CHAT_PASSWORD_PLACEHOLDER", nick, Color.Blue)
+        Assert.True(F.chatClient.Connect())
+        F.isChatConnected = True
+        F.inummess = 0
+        Try
+            Dim map As fymmapdraw = OpenMap(1003)
+            PressKey(map, Keys.Control Or Keys.C)
+            For Each c As Char In Chr(3) & "hold 2"
+                GetType(Control).GetMethod("OnKeyPress", Flags).Invoke(map, {New KeyPressEventArgs(c)})
+            Next
+            PressKey(map, Keys.Enter)
+            Assert.Equal("{ " & nick & " } hold 2", F.sTextMessage(0))
+            PressKey(map, Keys.Control Or Keys.C)
+            Assert.False(F.boldispchat)
+            map.Close()
+        Finally
+            F.chatClient.Disconnect()
+            F.chatClient = Nothing
+            F.isChatConnected = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SortListShowsTheSorts()
+        StartUp()
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 1)
+        PressKey(map, Keys.Shift Or Keys.D3)
+        PressKey(map, Keys.Shift Or Keys.OemQuestion)
+        Dim list As SortListForm = Application.OpenForms.OfType(Of SortListForm)().Single()
+        Dim rows As ListView = Find(Of ListView)(list, "ListView1")
+        Assert.Equal(249, rows.Items.Count)
+        Assert.Equal("Sort #1", rows.Items(0).SubItems(1).Text)
+        map.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SortNamedAndColouredIsSavedToTheSortFiles()
+        StartUp()
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 1)
+        WhenShown(Of SortColorPicker)(Sub(picker)
+                                           Find(Of NumericUpDown)(picker, "RedNumericUpDown").Value = 10
+                                           Find(Of NumericUpDown)(picker, "GreenNumericUpDown").Value = 20
+                                           Find(Of NumericUpDown)(picker, "BlueNumericUpDown").Value = 30
+                                           Find(Of Button)(picker, "OKButton").PerformClick()
+                                       End Sub)
+        PressKey(map, Keys.D9)
+        Dim sorts As SetSortsForm = Application.OpenForms.OfType(Of SetSortsForm)().Single()
+        Find(Of ListBox)(sorts, "SortListBox").SelectedIndex = 1
+        Find(Of TextBox)(sorts, "SortNameTextBox").Text = "Grain east"
+        Find(Of Button)(sorts, "SetColorButton").PerformClick()
+        Find(Of Button)(sorts, "OKButton").PerformClick()
+        Application.DoEvents()
+        Assert.Equal("Grain east", File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "nam"))(3))
+        Assert.Contains("2:&H1E140A", File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "hcf")))
+        map.Close()
+    End Sub
+    <Fact>
+    Public Sub HumpTrackSetUpFromTheCrestIsSavedToTheSwtFile()
+        StartUp()
+        ' The shipped yards have no hump: this copy of 1003 gets a crest (7) feeding a switch (8)
+        ' onto two sort tracks (9, 10).
+        File.AppendAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "yrd"), {
+            "L 7 100 500 300 500 7 7 8 8 32 0 0 0 -1",
+            "L 8 300 500 500 500 7 7 9 10 0 0 0 0 -1",
+            "L 9 500 500 800 450 8 8 9 9 0 0 0 0 -1",
+            "L 10 500 500 800 550 8 8 10 10 0 0 0 0 -1"})
+        Dim map As fymmapdraw = OpenMap(1003)
+        Try
+            RunFrames(map, 1)
+            Assert.True(map.isMapHumpYard)
+            PressKey(map, Keys.D0)
+            PressKey(map, Keys.Oemplus)
+            PressKey(map, Keys.Oemplus)
+            PressKey(map, Keys.OemQuestion)
+            PressKey(map, Keys.D0)
+            ' One track on hump 1 (crest 7), reached through switch 8 onto 9 rather than 10.
+            Assert.Equal({"HumpYard V3.0:1003:1:5", "1", "1:1:1:7", "1:0:0:0:0:0:8:9:10:0", "0"},
+                         File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "swt")))
+        Finally
+            map.Close()
+        End Try
+    End Sub
+End Class
