@@ -63,7 +63,8 @@ Public Class TrainExitForm
 
     Private Sub OKButton_Click(sender As Object, e As EventArgs) Handles OKButton.Click
         Dim exitData As TrainExitData = F.ReturnedTrainExitData
-        If DestinationsListBox.SelectedIndex >= 0 Then
+        ' A local delivery stays on this map: DoExit's CheckLocal and the saved train take ToMap.
+        If DestinationsListBox.SelectedIndex >= 0 AndAlso Not LocalRadioButton.Checked Then
             Dim con As MapConnection = listedConnections(DestinationsListBox.SelectedIndex)
             exitData.ToMap = con.ToMap
             exitData.ToExitID = con.ToExit

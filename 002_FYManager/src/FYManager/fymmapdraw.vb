@@ -66,7 +66,7 @@ Partial Public Class fymmapdraw
     Dim backgroundTextures() As Direct3D.Texture
     Dim texctrlpanel As Direct3D.Texture
     Dim texExitCtrl As Direct3D.Texture
-    Dim texconns() As Direct3D.Texture
+    Dim texconns() As Direct3D.Texture = {}
 
 
     'Sprites are the containers used to hold the textures drawn on the form
