@@ -118,6 +118,15 @@ Public Module MapWindowHarness
     End Sub
 
     ''' <summary>
+    ''' A left-button drag from one point of the client area to another.
+    ''' </summary>
+    Public Sub DragAt(map As fymmapdraw, fromX As Integer, fromY As Integer, toX As Integer, toY As Integer)
+        Raise(map, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, fromX, fromY, 0))
+        Raise(map, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, toX, toY, 0))
+        Raise(map, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, toX, toY, 0))
+    End Sub
+
+    ''' <summary>
     ''' Runs the window's game loop for a number of frames, each after a short pause so the game
     ''' clock moves on.
     ''' </summary>

@@ -37,8 +37,29 @@ Public Class Train
 
     Public Property Speed As Single
     Public Property TargetSpeed As Single
+    Private _throttleSetting As Integer
+    Private _brakeSetting As Integer
+
+    ''' <summary>
+    ''' Held within 0 to 8: the keys and the control panel sliders step or drag past the ends.
+    ''' </summary>
     Public Property ThrottleSetting As Integer
+        Get
+            Return _throttleSetting
+        End Get
+        Set(value As Integer)
+            _throttleSetting = Math.Max(0, Math.Min(MAX_SETTING, value))
+        End Set
+    End Property
+
     Public Property BrakeSetting As Integer
+        Get
+            Return _brakeSetting
+        End Get
+        Set(value As Integer)
+            _brakeSetting = Math.Max(0, Math.Min(MAX_SETTING, value))
+        End Set
+    End Property
     ''' <summary>
     ''' Divides the distance run each frame; counted down to 1 while moving, so a train eases off.
     ''' </summary>

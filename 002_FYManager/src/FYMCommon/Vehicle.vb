@@ -116,9 +116,18 @@ Public MustInherit Class Vehicle
     Public Property CarCoupledEnd2 As Vehicle
     Public Property Train As Train
     ''' <summary>
-    ''' Seconds during which the vehicle will not couple again after a cut.
+    ''' Seconds during which the vehicle will not couple again after a cut; the map counts it
+    ''' down and couples again once it stands at 0, so it stops there.
     ''' </summary>
     Public Property UncoupleTimeout As Single
+        Get
+            Return _uncoupleTimeout
+        End Get
+        Set(value As Single)
+            _uncoupleTimeout = Math.Max(0, value)
+        End Set
+    End Property
+    Private _uncoupleTimeout As Single
     Public Property HasLeftMap As Boolean
     Public Property GraphicsPixelOffsetIndex As Integer
     Public Property GraphicsPixelOffsetIndex2 As Integer

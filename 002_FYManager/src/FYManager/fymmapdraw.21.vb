@@ -298,7 +298,7 @@ Partial Public Class fymmapdraw
             .OriginatingUser = GameData.Options.StringOption("Username"),
             .TS1 = ts1, .TS2 = ts1,
             .X1 = xstart, .Y1 = ystart,
-            .X2 = xstart, .Y2 = yEnd
+            .X2 = xEnd, .Y2 = yEnd
         }
 
         trnIM.AddVehicleFront(im, True, False)
