@@ -229,6 +229,35 @@ Public Class TrainsInOutTests
         map.Close()
     End Sub
 
+    <Fact>
+    Public Sub TrainPutAwayInPlaceComesBackWhereItStood()
+        StartUp()
+        Dim map As fymmapdraw = OpenWithInbound()
+        RunFrames(map, 20)
+        Dim stood As String() = map.SelectedTrain.Select(Function(v) v.TS1.id & ":" & v.X1 & ":" & v.TS2.id).ToArray()
+        WhenShown(Of RemoveTrainForm)(Sub(form)
+                                          Find(Of RadioButton)(form, "ByeInPlaceRadioButton").Checked = True
+                                          Find(Of Button)(form, "RemoveButton").PerformClick()
+                                      End Sub)
+        PressKey(map, Keys.F9)
+        ClickAt(map, 5 + 30, 5 + 190)
+        Dim errorShown As Boolean = False
+        Dim watch As System.Windows.Forms.Timer = WhenShown(Of ErrorText)(Sub(form)
+                                                                              errorShown = True
+                                                                              form.Close()
+                                                                          End Sub)
+
+        ' Run through the inbound list, which writes the .tr1 again before the map loads it.
+        WhenShown(Of InboundTrainsForm)(Sub(form) Find(Of Button)(form, "RunButton").PerformClick())
+        PressKey(map, Keys.Control Or Keys.Z)
+
+        watch.Stop()
+        Assert.False(errorShown)
+        Dim trn As Train = map.Trains.Values.Single(Function(t) t.IsTrainActive)
+        Assert.Equal(stood, trn.Select(Function(v) v.TS1.id & ":" & v.X1 & ":" & v.TS2.id).ToArray())
+        map.Close()
+    End Sub
+
     ''' <summary>
     ''' The main window, its menu item clicked; act handles the dialog it opens.
     ''' </summary>

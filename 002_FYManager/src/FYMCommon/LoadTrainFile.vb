@@ -164,6 +164,7 @@ Friend NotInheritable Class LoadTrainFile
                 End If
             Next
             axleSections.Add(Tuple.Create(sections(0), sections(1)))
+            v.FileSectionIDs = sections
             v.UpdateGraphicsData()
             trn.AddVehicleRear(v, isReversed, False)
             previous = v

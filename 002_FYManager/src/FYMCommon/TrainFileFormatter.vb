@@ -69,8 +69,8 @@ Friend Class TrainFileFormatter
             fileLines.Add("RouteSummary=" & String.Join(":", routeMiles))
             fileLines.Add("CarState=" & v.GetStateInteger())
             WriteHistory(v, fileLines)
-            WriteAxle(1, v.TS1, v.X1, v.Y1, v.IsAxle1DirForward, saveAsTR1, fileLines)
-            WriteAxle(2, v.TS2, v.X2, v.Y2, v.IsAxle2DirForward, saveAsTR1, fileLines)
+            WriteAxle(1, v.TS1, v.FileSectionIDs(0), v.X1, v.Y1, v.IsAxle1DirForward, saveAsTR1, fileLines)
+            WriteAxle(2, v.TS2, v.FileSectionIDs(1), v.X2, v.Y2, v.IsAxle2DirForward, saveAsTR1, fileLines)
             fileLines.Add("")
         Next
         fileLines.Add("")
@@ -89,13 +89,13 @@ Friend Class TrainFileFormatter
 
     ''' <summary>
     ''' A .tr1 or .wag keeps where the vehicle stands; a .trn, whose train enters at an exit, writes
-    ''' section 0 at 0, 0.
+    ''' section 0 at 0, 0. A vehicle not on a map's track keeps the section read from its file.
     ''' </summary>
-    Private Shared Sub WriteAxle(ByVal axle As Integer, ByVal ts As TrackSection, ByVal x As Single, ByVal y As Single, ByVal isForward As Boolean, ByVal keepPosition As Boolean, ByVal fileLines As List(Of String))
-        If Not keepPosition OrElse ts Is Nothing Then
-            ts = Nothing : x = 0 : y = 0
+    Private Shared Sub WriteAxle(ByVal axle As Integer, ByVal ts As TrackSection, ByVal fileSectionID As Integer, ByVal x As Single, ByVal y As Single, ByVal isForward As Boolean, ByVal keepPosition As Boolean, ByVal fileLines As List(Of String))
+        If Not keepPosition OrElse (ts Is Nothing AndAlso fileSectionID = 0) Then
+            ts = Nothing : fileSectionID = 0 : x = 0 : y = 0
         End If
-        fileLines.Add("LineAxle" & axle & "=" & If(ts Is Nothing, 0, ts.id))
+        fileLines.Add("LineAxle" & axle & "=" & If(ts Is Nothing, fileSectionID, ts.id))
         fileLines.Add("X" & axle & "=" & x.ToString("R"))
         fileLines.Add("Y" & axle & "=" & y.ToString("R"))
         fileLines.Add("D" & axle & "=" & If(isForward, 1, 0))

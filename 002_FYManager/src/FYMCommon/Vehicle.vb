@@ -109,6 +109,10 @@ Public MustInherit Class Vehicle
     Public Property Y2 As Single
     Public Property TS1 As TrackSection
     Public Property TS2 As TrackSection
+    ''' <summary>
+    ''' The axles' section IDs as read from a train file; written back while TS1 or TS2 is not set.
+    ''' </summary>
+    Friend Property FileSectionIDs As Integer() = {0, 0}
     Public Property IsAxle1DirForward As Boolean = True
     Public Property IsAxle2DirForward As Boolean = True
     Public Property IsReversedInTrain As Boolean
