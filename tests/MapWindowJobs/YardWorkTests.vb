@@ -1,5 +1,6 @@
 Imports System.Drawing
 Imports System.Reflection
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports FYMCommon
 Imports FYManager
@@ -270,16 +271,26 @@ Public Class YardWorkTests
         Assert.Contains("2:&H1E140A", File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "hcf")))
         map.Close()
     End Sub
+
+    ''' <summary>
+    ''' The shipped yards have no hump: this copy of 1003 gets an approach (11) to a crest (7)
+    ''' feeding a switch (8) onto two sort tracks (9 then 12, 10 then 13).
+    ''' </summary>
+    Private Shared Sub AddHumpToYard()
+        File.AppendAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "yrd"), {
+            "L 11 100 500 300 500 11 11 7 7 0 0 0 0 -1",
+            "L 7 300 500 400 500 11 11 8 8 32 0 0 0 -1",
+            "L 8 400 500 420 500 7 7 9 10 0 0 0 0 -1",
+            "L 9 420 500 520 480 8 8 12 12 0 0 0 0 -1",
+            "L 10 420 500 520 520 8 8 13 13 0 0 0 0 -1",
+            "L 12 520 480 800 480 9 9 12 12 0 0 0 0 -1",
+            "L 13 520 520 800 520 10 10 13 13 0 0 0 0 -1"})
+    End Sub
+
     <Fact>
     Public Sub HumpTrackSetUpFromTheCrestIsSavedToTheSwtFile()
         StartUp()
-        ' The shipped yards have no hump: this copy of 1003 gets a crest (7) feeding a switch (8)
-        ' onto two sort tracks (9, 10).
-        File.AppendAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "yrd"), {
-            "L 7 100 500 300 500 7 7 8 8 32 0 0 0 -1",
-            "L 8 300 500 500 500 7 7 9 10 0 0 0 0 -1",
-            "L 9 500 500 800 450 8 8 9 9 0 0 0 0 -1",
-            "L 10 500 500 800 550 8 8 10 10 0 0 0 0 -1"})
+        AddHumpToYard()
         Dim map As fymmapdraw = OpenMap(1003)
         Try
             RunFrames(map, 1)
@@ -292,6 +303,73 @@ Public Class YardWorkTests
             ' One track on hump 1 (crest 7), reached through switch 8 onto 9 rather than 10.
             Assert.Equal({"HumpYard V3.0:1003:1:5", "1", "1:1:1:7", "1:0:0:0:0:0:8:9:10:0", "0"},
                          File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "swt")))
+        Finally
+            map.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Setup mode (0) from the crest: two steps out (=) reach the sort track the switch is lined
+    ''' to, which is added (/) before setup ends (0).
+    ''' </summary>
+    Private Shared Sub AddHumpTrack(map As fymmapdraw)
+        For Each key As Keys In {Keys.D0, Keys.Oemplus, Keys.Oemplus, Keys.OemQuestion, Keys.D0}
+            PressKey(map, key)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub CarsPushedOverTheCrestAreCutAndSwitchedToTheirSortTracks()
+        StartUp()
+        AddHumpToYard()
+        ' Sort 1 takes boxcars (car type 4), sort 2 covered hoppers (7).
+        File.WriteAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "set"), {"HumpYard V2.0:1003:2", "0", "1:64", "1:67"})
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 1)
+        AddHumpTrack(map)
+        Dim sw As Switch = DirectCast(Field(map, "switches"), Dictionary(Of Integer, Switch)).Values.Single(Function(s) s.commonLeg.id = 8)
+        Dim lever As Point = ScreenPoint(map, sw.leverX1, sw.leverY1)
+        ClickAt(map, lever.X, lever.Y)
+        AddHumpTrack(map)
+        map.Close()
+        ' Track 1 (switch 8 to 9) takes sort 1, track 2 (to 10) sort 2.
+        Dim swt As String = F.GameDataPaths.GetYardDataFilepath(1003, "swt")
+        Dim lines As String() = File.ReadAllLines(swt)
+        Assert.Equal({"1:0:0:0:0:0:8:9:10:0", "1:0:0:0:0:0:8:10:9:0"}, lines.Skip(3).Take(2))
+        lines(3) = "1:1" & lines(3).Substring(3)
+        lines(4) = "1:2" & lines(4).Substring(3)
+        File.WriteAllLines(swt, lines)
+
+        map = OpenMap(1003)
+        Try
+            RunFrames(map, 1)
+            ' The shipped train (locomotive, two boxcars, covered hopper) stands on the approach
+            ' heading west, locomotive first; A turns it to push the cars east at 5 mph.
+            Dim text As String = File.ReadAllText(Path.Combine(ServerDir, "Trains", "Y1003-01E01F003C0-001-Dispatcher.trn")).Replace("Speed=25:25", "Speed=0:0")
+            Dim x As Single = 200
+            text = Regex.Replace(text, "LineAxle1=0\r?\nX1=0\r?\nY1=0\r?\nD1=1\r?\nLineAxle2=0\r?\nX2=0\r?\nY2=0\r?\nD2=1",
+                Function(m)
+                    Dim rear As Single = x + If(x = 200, 17.9832F, 18.288F)
+                    Dim axles As String = $"LineAxle1=11{vbLf}X1={x}{vbLf}Y1=500{vbLf}D1=0{vbLf}LineAxle2=11{vbLf}X2={rear}{vbLf}Y2=500{vbLf}D2=0"
+                    x = rear
+                    Return axles
+                End Function)
+            File.WriteAllText(Path.Combine(F.GameDataPaths.TrainsDirPath, "Y1003-01E01F003C0-001-Dispatcher.tr1"), text)
+            WhenShown(Of InboundTrainsForm)(Sub(form) Find(Of Button)(form, "RunButton").PerformClick())
+            PressKey(map, Keys.Control Or Keys.Z)
+            Dim loco As Vehicle = map.SelectedTrain.FirstVehicle
+            Dim cars As List(Of Vehicle) = map.SelectedTrain.Skip(1).ToList()
+            PressKey(map, Keys.A)
+            Dim frames As Integer = 0
+            While cars.Any(Function(c) c.TS1.id < 12 OrElse c.Train.Speed > 0) AndAlso frames < 3000
+                RunFrames(map, 1, 5)
+                frames += 1
+            End While
+            ' Each car is cut off at the crest and switched to its sort's track: the boxcars to
+            ' track 1 (9, 12), where the second couples to the first, the hopper to track 2 (10, 13).
+            Assert.Equal({12, 12, 13}, cars.Select(Function(c) c.TS1.id))
+            Assert.Equal({"HJ Track 1", "HJ Track 1", "HJ Track 2"}, cars.Select(Function(c) c.Train.Name))
+            Assert.Equal({2, 2, 1, 1}, {cars(0).Train.NumVehicles, cars(1).Train.NumVehicles, cars(2).Train.NumVehicles, loco.Train.NumVehicles})
         Finally
             map.Close()
         End Try

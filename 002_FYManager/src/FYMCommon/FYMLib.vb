@@ -88,11 +88,13 @@ Public Module FYMLib
     End Function
 
     ''' <summary>
-    ''' True when (x, y) lies on the segment (x1, y1)-(x2, y2), within the 2.5 map units the
-    ''' coupling search allows around a train's ends.
+    ''' True when (x, y) lies on the segment (x1, y1)-(x2, y2): between its ends, within the 2.5 map
+    ''' units the coupling search allows to the side. A point short of an end is not on it.
     ''' </summary>
     Public Function IsPointOnLine(x1 As Double, y1 As Double, x2 As Double, y2 As Double, x As Double, y As Double) As Boolean
-        Return GeometricOperations.GetDistanceToSegment(x1, y1, x2, y2, x, y) <= 2.5
+        Dim along As Double = (x - x1) * (x2 - x1) + (y - y1) * (y2 - y1)
+        Return along >= 0 AndAlso along <= GeometricOperations.GetDistanceBetweenPointsSquared(x1, y1, x2, y2) AndAlso
+            GeometricOperations.GetDistanceToSegment(x1, y1, x2, y2, x, y) <= 2.5
     End Function
 
     ''' <summary>
