@@ -89,13 +89,13 @@ Partial Public Class fymmapdraw
                     lines.Add(String.Concat(ct, " ", ittltrk(ct), " ", ibtrk(ct), " ", ixttl(ct), " ", iyttl(ct), " ", "0 0 0 0"))
                 Else
                     lines.Add(String.Concat(ct, " ", ittltrk(ct), " ", ibtrk(ct), " ", ixttl(ct), " ", iyttl(ct), " ", CStr(trackSections(ittltrk(ct)).ConnA), " " _
-                             , CStr(trackSections(ittltrk(ct)).ConnB), " ", trackSections(ittltrk(ct)).ConnC, " ", trackSections(ittltrk(ct)).ConnD))
+                             , CStr(trackSections(ittltrk(ct)).ConnB), " ", CStr(trackSections(ittltrk(ct)).ConnC), " ", CStr(trackSections(ittltrk(ct)).ConnD)))
                 End If
             Next
 
             ' Turntable arrays are read from 1 to numTurntables, while the lead arrays start at 0.
             For ct As Integer = 1 To numTurntables
-                lines.Add(String.Concat(CStr(trackSections(TTtrack(ct)).ConnA), " ", CStr(trackSections(TTtrack(ct)).ConnB), " ", trackSections(TTtrack(ct)).ConnC, " " _
+                lines.Add(String.Concat(CStr(trackSections(TTtrack(ct)).ConnA), " ", CStr(trackSections(TTtrack(ct)).ConnB), " ", CStr(trackSections(TTtrack(ct)).ConnC), " " _
                          , CStr(trackSections(TTtrack(ct)).ConnD), " ", ittx1(ct), " ", itty1(ct), " ", ittx2(ct), " ", itty2(ct), " ", ttangle(ct)))
             Next
         End If

@@ -472,6 +472,7 @@ Partial Public Class fymmapdraw
             If trackSections(iSidingTrackSectionsArray(nearestSiding)).ulMask = GameData.CarTypes(25).BitMask And bolallowcreate Then
                 F_CreateRoadRailersDialog.ShowDialog(Me)
                 If bolbogiemake Then
+                    itcsnew = 1000
                     CreateBogies(ithissiding, GameData.CarTypes(25), 1)
                 End If
             Else
