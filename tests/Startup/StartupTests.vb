@@ -336,6 +336,21 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub MapRevisionsListReplacesTheLocalCopyWithTheServersAndShowsIt()
+        Dim form As F = StartedF("TestPlayer")
+        Try
+            File.WriteAllText(GameDataPaths.GetINIFilepath("MapRNotes.rtf"), "old list")
+            DirectCast(Member(form, "Map_MapRevisions_ToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+            Dim revisions = DirectCast(Member(form, "MapRevisionsForm"), Form)
+            Assert.Equal("Map Revisions", revisions.Text)
+            Assert.Contains("1003 Lakeview", DirectCast(Field(revisions, "RichTextBox1"), RichTextBox).Text)
+            revisions.Close()
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ClosingBacksUpThePlayedMapsWhereTheRestoreFormLooks()
         Dim user As String = "Bk" & Guid.NewGuid().ToString("N").Substring(0, 8)
         Dim form As F = NewF(user)
