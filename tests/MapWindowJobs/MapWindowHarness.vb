@@ -63,7 +63,7 @@ Public Module MapWindowHarness
         F.bolnewbie = False
         F.isOfflineMode = True
         F.ilogon = ((DateTime.Now.Year - 2017) * 365) + DateTime.Now.DayOfYear
-        For Each id As Integer In {1003, 1004}
+        For Each id As Integer In {1001, 1003, 1004}
             For Each extension As String In {"yrd", "jpg", "his"}
                 File.Copy(Path.Combine(ServerDir, "MapFiles", id.ToString(), id & "." & extension), F.GameDataPaths.GetYardDataFilepath(id, extension))
             Next

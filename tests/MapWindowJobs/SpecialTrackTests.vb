@@ -3,8 +3,8 @@ Imports System.Windows.Forms
 Imports FYMCommon
 Imports FYManager
 
-' Track the shipped yards lack: a roadrailer siding and a turntable, each added to the test's
-' own copy of map 1003's .yrd, worked through the map window's own clicks, keys and frames.
+' Shipped map 1001's roadrailer siding and turntable, worked through the map window's own clicks,
+' keys and frames.
 <Collection("GameData")>
 Public Class SpecialTrackTests
     Implements IDisposable
@@ -27,18 +27,16 @@ Public Class SpecialTrackTests
 
     <Fact>
     Public Sub ClickOnARoadrailerSidingCreatesAndEntersATrainOfBogies()
-        StartUp()
-        ' A lead (7) and, beyond it, unload siding 3 (8) whose mask is the roadrailer type's; the
-        ' map's unload mask takes the type as FYMYards.zip would for such a yard.
+        ' Only the yardmaster (FYMYMRR.zip: TestPlayer for 1001) creates roadrailers.
+        StartUp("TestPlayer")
+        F.StrYMaster(1) = "TestPlayer"
+        ' A lead (18) and, beyond it, unload siding 5 (19, 300..700 x 680) whose mask is the
+        ' roadrailer type's.
         Dim roadrailer As CarType = GameData.CarTypes(25)
-        File.AppendAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "yrd"), {
-            "L 7 100 500 300 500 7 7 8 8 0 0 0 0 -1",
-            "L 8 300 500 700 500 7 7 8 8 4 0 3 " & roadrailer.BitMask & " -1"})
-        GameData.Maps(1003).UnloadMask = GameData.Maps(1003).UnloadMask Or roadrailer.BitMask
         F.defaultcarfiles = New String(256) {}
         F.defaultcarfiles(roadrailer.ParentTypeID) = "25-RoadRailer.CMF"
         File.WriteAllLines(Path.Combine(F.GameDataPaths.CarMarksDirPath, "25-RoadRailer.CMF"), {"Car 25", "NSRZ:1:200"})
-        Dim map As fymmapdraw = OpenMap(1003)
+        Dim map As fymmapdraw = OpenMap(1001)
         RunFrames(map, 1)
         WhenShown(Of CreateRoadrailersDialog)(Sub(dialog) DirectCast(dialog.Controls.Find("CreateButton", True).Single(), Button).PerformClick())
         ' A refusal (ErrorText) is closed so the test fails rather than waits.
@@ -47,7 +45,7 @@ Public Class SpecialTrackTests
                                                          refused = F.errnum
                                                          dialog.Close()
                                                      End Sub)
-        ClickAt(map, CInt(500 - CInt(Field(map, "lefthook")) + GameViewForm.DrawWidth / 2), CInt(500 - CInt(Field(map, "tophook")) + GameViewForm.DrawHeight / 2))
+        ClickAt(map, CInt(500 - CInt(Field(map, "lefthook")) + GameViewForm.DrawWidth / 2), CInt(680 - CInt(Field(map, "tophook")) + GameViewForm.DrawHeight / 2))
         guard.Stop()
         Assert.Equal(0, refused)
         ' 400 units of siding hold 27 bogies of 48 ft (14.63 units), laid from the lead's end.
@@ -56,7 +54,7 @@ Public Class SpecialTrackTests
         Assert.All(bogies.Cast(Of Vehicle)(), Sub(v)
                                                   Assert.Equal("RoadRailer Bogie", v.Name)
                                                   Assert.Same(roadrailer, v.CarType)
-                                                  Assert.Equal(8, CInt(v.TS1))
+                                                  Assert.Equal(19, CInt(v.TS1))
                                               End Sub)
         map.Close()
     End Sub
@@ -64,17 +62,14 @@ Public Class SpecialTrackTests
     <Fact>
     Public Sub TurntableTurnsTheLocoOnItHalfwayRoundAcrossASavedSession()
         StartUp()
-        ' A lead (7) ending at a 20-unit turntable (8) centred on (460, 500).
-        File.AppendAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "yrd"), {
-            "L 7 400 500 450 500 7 7 8 8 8192 0 0 0 -1",
-            "L 8 450 500 470 500 7 7 8 8 8 0 0 0 -1"})
+        ' A lead (16) ending at a 20-unit turntable (17) centred on (460, 600).
         ' The shipped train's locomotive alone, saved standing on the table heading east.
         Dim text As String = File.ReadAllText(Path.Combine(ServerDir, "Trains", "Y1003-01E01F003C0-001-Dispatcher.trn")).Replace("Speed=25:25", "Speed=0:0")
-        text = text.Substring(0, text.IndexOf("[CarID=2]")).Replace("LineAxle1=0", "LineAxle1=8").Replace("LineAxle2=0", "LineAxle2=8") _
-            .Replace("X1=0", "X1=469").Replace("Y1=0", "Y1=500").Replace("X2=0", "X2=451.0168").Replace("Y2=0", "Y2=500")
-        Const filename As String = "Y1003-01E01F000C0-001-Dispatcher.tr1"
+        text = text.Substring(0, text.IndexOf("[CarID=2]")).Replace("LineAxle1=0", "LineAxle1=17").Replace("LineAxle2=0", "LineAxle2=17") _
+            .Replace("X1=0", "X1=469").Replace("Y1=0", "Y1=600").Replace("X2=0", "X2=451.0168").Replace("Y2=0", "Y2=600")
+        Const filename As String = "Y1001-01E01F000C0-001-Dispatcher.tr1"
         File.WriteAllText(F.GameDataPaths.GetTrainFilepath(filename), text)
-        Dim map As fymmapdraw = OpenMap(1003)
+        Dim map As fymmapdraw = OpenMap(1001)
         RunFrames(map, 1)
         WhenShown(Of InboundTrainsForm)(Sub(form) DirectCast(form.Controls.Find("RunButton", True).Single(), Button).PerformClick())
         PressKey(map, Keys.Control Or Keys.Z)
@@ -84,16 +79,16 @@ Public Class SpecialTrackTests
         Assert.Equal("Turntable 1", map.SelectedTrain.Name)
         RunFrames(map, 10, 50)
         map.Close()
-        Dim wag As String() = File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "wag"))
+        Dim wag As String() = File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1001, "wag"))
         Dim block As Integer = Array.IndexOf(wag, "<Turntable>")
         Assert.Equal("1:1", wag(block + 1))
         Dim table As String() = wag(block + 4).Split(" "c)
-        Assert.Equal({"8", "8", "8", "8"}, table.Take(4))
+        Assert.Equal({"17", "17", "17", "17"}, table.Take(4))
         Dim angle As Single = CSng(table(8))
         Assert.InRange(angle, 0.01F, 3.1F)
         ' Reopened, the table turns on from where it stood until half a circle, then joins the
         ' lead again with the loco turned end for end.
-        map = OpenMap(1003)
+        map = OpenMap(1001)
         Dim active = DirectCast(Field(map, "bolturntableactive"), Boolean())
         Assert.True(active(1))
         For i As Integer = 1 To 400
@@ -104,8 +99,8 @@ Public Class SpecialTrackTests
         Dim loco As Vehicle = Trains(map).Values.Single().FirstVehicle
         Assert.InRange(loco.X1, 450.5F, 451.5F)
         Assert.InRange(loco.X2, 468.5F, 469.5F)
-        Dim turntable = DirectCast(Field(map, "trackSections"), Dictionary(Of Integer, TrackSection))(8)
-        Assert.Equal(7, CInt(turntable.ConnC))
+        Dim turntable = DirectCast(Field(map, "trackSections"), Dictionary(Of Integer, TrackSection))(17)
+        Assert.Equal(16, CInt(turntable.ConnC))
         map.Close()
     End Sub
 End Class

@@ -272,26 +272,10 @@ Public Class YardWorkTests
         map.Close()
     End Sub
 
-    ''' <summary>
-    ''' The shipped yards have no hump: this copy of 1003 gets an approach (11) to a crest (7)
-    ''' feeding a switch (8) onto two sort tracks (9 then 12, 10 then 13).
-    ''' </summary>
-    Private Shared Sub AddHumpToYard()
-        File.AppendAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "yrd"), {
-            "L 11 100 500 300 500 11 11 7 7 0 0 0 0 -1",
-            "L 7 300 500 400 500 11 11 8 8 32 0 0 0 -1",
-            "L 8 400 500 420 500 7 7 9 10 0 0 0 0 -1",
-            "L 9 420 500 520 480 8 8 12 12 0 0 0 0 -1",
-            "L 10 420 500 520 520 8 8 13 13 0 0 0 0 -1",
-            "L 12 520 480 800 480 9 9 12 12 0 0 0 0 -1",
-            "L 13 520 520 800 520 10 10 13 13 0 0 0 0 -1"})
-    End Sub
-
     <Fact>
     Public Sub HumpTrackSetUpFromTheCrestIsSavedToTheSwtFile()
         StartUp()
-        AddHumpToYard()
-        Dim map As fymmapdraw = OpenMap(1003)
+        Dim map As fymmapdraw = OpenMap(1001)
         Try
             RunFrames(map, 1)
             Assert.True(map.isMapHumpYard)
@@ -301,8 +285,8 @@ Public Class YardWorkTests
             PressKey(map, Keys.OemQuestion)
             PressKey(map, Keys.D0)
             ' One track on hump 1 (crest 7), reached through switch 8 onto 9 rather than 10.
-            Assert.Equal({"HumpYard V3.0:1003:1:5", "1", "1:1:1:7", "1:0:0:0:0:0:8:9:10:0", "0"},
-                         File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "swt")))
+            Assert.Equal({"HumpYard V3.0:1001:1:5", "1", "1:1:1:7", "1:0:0:0:0:0:8:9:10:0", "0"},
+                         File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1001, "swt")))
         Finally
             map.Close()
         End Try
@@ -321,10 +305,9 @@ Public Class YardWorkTests
     <Fact>
     Public Sub CarsPushedOverTheCrestAreCutAndSwitchedToTheirSortTracks()
         StartUp()
-        AddHumpToYard()
         ' Sort 1 takes boxcars (car type 4), sort 2 covered hoppers (7).
-        File.WriteAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "set"), {"HumpYard V2.0:1003:2", "0", "1:64", "1:67"})
-        Dim map As fymmapdraw = OpenMap(1003)
+        File.WriteAllLines(F.GameDataPaths.GetYardDataFilepath(1001, "set"), {"HumpYard V2.0:1001:2", "0", "1:64", "1:67"})
+        Dim map As fymmapdraw = OpenMap(1001)
         RunFrames(map, 1)
         AddHumpTrack(map)
         Dim sw As Switch = DirectCast(Field(map, "switches"), Dictionary(Of Integer, Switch)).Values.Single(Function(s) s.commonLeg.id = 8)
@@ -333,14 +316,14 @@ Public Class YardWorkTests
         AddHumpTrack(map)
         map.Close()
         ' Track 1 (switch 8 to 9) takes sort 1, track 2 (to 10) sort 2.
-        Dim swt As String = F.GameDataPaths.GetYardDataFilepath(1003, "swt")
+        Dim swt As String = F.GameDataPaths.GetYardDataFilepath(1001, "swt")
         Dim lines As String() = File.ReadAllLines(swt)
         Assert.Equal({"1:0:0:0:0:0:8:9:10:0", "1:0:0:0:0:0:8:10:9:0"}, lines.Skip(3).Take(2))
         lines(3) = "1:1" & lines(3).Substring(3)
         lines(4) = "1:2" & lines(4).Substring(3)
         File.WriteAllLines(swt, lines)
 
-        map = OpenMap(1003)
+        map = OpenMap(1001)
         Try
             RunFrames(map, 1)
             ' The shipped train (locomotive, two boxcars, covered hopper) stands on the approach
@@ -354,7 +337,7 @@ Public Class YardWorkTests
                     x = rear
                     Return axles
                 End Function)
-            File.WriteAllText(Path.Combine(F.GameDataPaths.TrainsDirPath, "Y1003-01E01F003C0-001-Dispatcher.tr1"), text)
+            File.WriteAllText(Path.Combine(F.GameDataPaths.TrainsDirPath, "Y1001-01E01F003C0-001-Dispatcher.tr1"), text)
             WhenShown(Of InboundTrainsForm)(Sub(form) Find(Of Button)(form, "RunButton").PerformClick())
             PressKey(map, Keys.Control Or Keys.Z)
             Dim loco As Vehicle = map.SelectedTrain.FirstVehicle
