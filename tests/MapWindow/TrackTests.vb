@@ -6,15 +6,6 @@ Imports FYMCommon
 <Collection("GameData")>
 Public Class TrackTests
 
-    Private Shared ReadOnly ServerDir As String = FindServerDir()
-
-    Private Shared Function FindServerDir() As String
-        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not Directory.Exists(Path.Combine(dir.FullName, "002_FYManager", "server", "MapFiles"))
-            dir = dir.Parent
-        End While
-        Return Path.Combine(dir.FullName, "002_FYManager", "server")
-    End Function
 
     Private Class Yard
         Public Sections As Dictionary(Of Integer, TrackSection)

@@ -8,15 +8,6 @@ Imports FYManager
 <Collection("GameData")>
 Public Class MapsAndTrainsWindowTests
 
-    Private Shared ReadOnly ServerDir As String = FindServerDir()
-
-    Private Shared Function FindServerDir() As String
-        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not Directory.Exists(Path.Combine(dir.FullName, "002_FYManager", "server", "MapFiles"))
-            dir = dir.Parent
-        End While
-        Return Path.Combine(dir.FullName, "002_FYManager", "server")
-    End Function
 
     ''' <summary>
     ''' A fresh data folder and the state start-up leaves: the world, the player, the server.
@@ -56,20 +47,6 @@ Public Class MapsAndTrainsWindowTests
         Find(Of Button)(parent, name).PerformClick()
     End Sub
 
-    ''' <summary>
-    ''' Acts on a modal form of type T once it shows; the timer ticks inside its message loop.
-    ''' </summary>
-    Private Shared Function WhenShown(Of T As Form)(act As Action(Of T)) As System.Windows.Forms.Timer
-        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
-        AddHandler timer.Tick, Sub()
-                                   Dim form As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(shown) shown.Visible)
-                                   If form Is Nothing Then Return
-                                   timer.Stop()
-                                   act(form)
-                               End Sub
-        timer.Start()
-        Return timer
-    End Function
 
     Private Shared Function NewTrainName(player As String, extension As String) As String
         Return New TrainFilename With {.MapID = MapID.FromInt(1003), .ExitNumber = 1, .LocoCount = 1, .CarCount = 0, .CabooseCount = 0,

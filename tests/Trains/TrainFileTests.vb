@@ -6,15 +6,6 @@ Imports FYMCommon
 <Collection("GameData")>
 Public Class TrainFileTests
 
-    Private Shared ReadOnly ServerDir As String = FindServerDir()
-
-    Private Shared Function FindServerDir() As String
-        Dim dir As New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
-        While Not Directory.Exists(Path.Combine(dir.FullName, "002_FYManager", "server", "ConfigFiles"))
-            dir = dir.Parent
-        End While
-        Return Path.Combine(dir.FullName, "002_FYManager", "server")
-    End Function
 
     Friend Shared Sub LoadWorld()
         Dim config As String = Path.Combine(ServerDir, "ConfigFiles")
