@@ -40,12 +40,15 @@ Public Class TrainInfoTests
         For Each row As Integer In rows
             list.Items(row).Selected = True
         Next
+        ' The window enables its buttons from the selection events; let them all arrive first.
+        Application.DoEvents()
     End Sub
 
     Private Shared Sub Pick(form As Form, listName As String, text As String)
         Dim list As ListControl = Ctl(Of ListControl)(form, listName)
         Dim items As IEnumerable = If(TypeOf list Is ListBox, CType(DirectCast(list, ListBox).Items, IEnumerable), DirectCast(list, ComboBox).Items)
         list.SelectedIndex = items.Cast(Of Object)().ToList().FindIndex(Function(item) item.ToString().Contains(text))
+        Application.DoEvents()
     End Sub
 
     ''' <summary>
