@@ -26,7 +26,7 @@ Public Class DrivingTests
     ''' inbound trains dialog's Run button leaves it.
     ''' </summary>
     Private Shared Function EnterInPlace(map As fymmapdraw, section As Integer, frontX As Single, y As Single) As Train
-        Dim text As String = File.ReadAllText(Path.Combine(ServerDir, "Trains", ShippedTrain)).Replace("Speed=25:25", "Speed=0:0")
+        Dim text As String = File.ReadAllText(ShippedTrainFile(ShippedTrain)).Replace("Speed=25:25", "Speed=0:0")
         Dim x As Single = frontX
         Dim car As Integer = 0
         text = Regex.Replace(text, "LineAxle1=0\r?\nX1=0\r?\nY1=0\r?\nD1=1\r?\nLineAxle2=0\r?\nX2=0\r?\nY2=0\r?\nD2=1",

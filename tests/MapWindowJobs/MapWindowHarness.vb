@@ -71,6 +71,17 @@ Public Module MapWindowHarness
     End Sub
 
     ''' <summary>
+    ''' A train the server holds in /Trains, packed as an upload leaves it, unpacked into a
+    ''' temporary folder: the path of its .trn file.
+    ''' </summary>
+    Public Function ShippedTrainFile(name As String) As String
+        Dim trainPath As String = Path.Combine(Path.GetTempPath(), "fymtrain-" & Guid.NewGuid().ToString("N"), name)
+        Directory.CreateDirectory(Path.GetDirectoryName(trainPath))
+        FYMLib.Unzip(Path.Combine(ServerDir, "Trains", name.Replace(".trn", ".zrn")), trainPath)
+        Return trainPath
+    End Function
+
+    ''' <summary>
     ''' The map window on a map, opened from the Maps and Trains window's Open Map button.
     ''' </summary>
     Public Function OpenMap(mapID As Integer) As fymmapdraw

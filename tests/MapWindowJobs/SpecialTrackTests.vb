@@ -33,9 +33,13 @@ Public Class SpecialTrackTests
         ' A lead (18) and, beyond it, unload siding 5 (19, 300..700 x 680) whose mask is the
         ' roadrailer type's.
         Dim roadrailer As CarType = GameData.CarTypes(25)
+        ' The default car marks files start-up makes from the served FYMCarMarks2.ini, and their index.
+        Dim count As Integer = ConfigFileReaders.ReadCarMarksFile(F.GameDataPaths.GetINIFilepath("FYMCarMarks2.ini"))
+        GetType(F).GetMethod("CreateDefaultCarMarksFiles", Flags).Invoke(New F(), {count, True, 2})
         F.defaultcarfiles = New String(256) {}
-        F.defaultcarfiles(roadrailer.ParentTypeID) = "25-RoadRailer.CMF"
-        File.WriteAllLines(Path.Combine(F.GameDataPaths.CarMarksDirPath, "25-RoadRailer.CMF"), {"Car 25", "NSRZ:1:200"})
+        For Each entry As String() In File.ReadAllLines(Path.Combine(F.GameDataPaths.CarMarksDirPath, "CMDefault.CMF")).Select(Function(line) line.Split(":"c))
+            F.defaultcarfiles(CInt(entry(0))) = entry(1)
+        Next
         Dim map As fymmapdraw = OpenMap(1001)
         RunFrames(map, 1)
         WhenShown(Of CreateRoadrailersDialog)(Sub(dialog) DirectCast(dialog.Controls.Find("CreateButton", True).Single(), Button).PerformClick())
@@ -60,11 +64,40 @@ Public Class SpecialTrackTests
     End Sub
 
     <Fact>
+    Public Sub ATrainInAtTheExitIsDrivenDownTheLadderOntoTheTurntable()
+        StartUp()
+        Const filename As String = "Y1001-01E01F002C1-001-Dispatcher.trn"
+        File.Copy(ShippedTrainFile(filename), F.GameDataPaths.GetTrainFilepath(filename))
+        Dim map As fymmapdraw = OpenMap(1001)
+        RunFrames(map, 1)
+        ' The exit's switch (on section 1) onto the ladder, and the ladder's switch (on 25) onto
+        ' the turntable lead.
+        For Each common As Integer In {1, 25}
+            Dim sw As Switch = DirectCast(Field(map, "switches"), Dictionary(Of Integer, Switch)).Values.Single(Function(s) s.commonLeg.id = common)
+            ClickAt(map, CInt(sw.leverX1 - CInt(Field(map, "lefthook")) + GameViewForm.DrawWidth / 2), CInt(sw.leverY1 - CInt(Field(map, "tophook")) + GameViewForm.DrawHeight / 2))
+            Assert.False(sw.IsNormal)
+        Next
+        WhenShown(Of InboundTrainsForm)(Sub(form) DirectCast(form.Controls.Find("RunButton", True).Single(), Button).PerformClick())
+        PressKey(map, Keys.Control Or Keys.Z)
+        ' The locomotive leads from the exit, along the ladder (22, 24, 25) and the lead (28, 29,
+        ' 16), onto the table (17).
+        Dim loco As Vehicle = map.SelectedTrain.FirstVehicle
+        Dim passed As New List(Of Integer) From {loco.TS1.id}
+        For frame As Integer = 1 To 3000
+            If loco.TS1.id = 17 Then Exit For
+            RunFrames(map, 1, 5)
+            If passed.Last() <> loco.TS1.id Then passed.Add(loco.TS1.id)
+        Next
+        Assert.Equal({1, 22, 24, 25, 28, 29, 16, 17}, passed)
+        map.Close()
+    End Sub
+
+    <Fact>
     Public Sub TurntableTurnsTheLocoOnItHalfwayRoundAcrossASavedSession()
         StartUp()
         ' A lead (16) ending at a 20-unit turntable (17) centred on (460, 600).
         ' The shipped train's locomotive alone, saved standing on the table heading east.
-        Dim text As String = File.ReadAllText(Path.Combine(ServerDir, "Trains", "Y1003-01E01F003C0-001-Dispatcher.trn")).Replace("Speed=25:25", "Speed=0:0")
+        Dim text As String = File.ReadAllText(ShippedTrainFile("Y1003-01E01F003C0-001-Dispatcher.trn")).Replace("Speed=25:25", "Speed=0:0")
         text = text.Substring(0, text.IndexOf("[CarID=2]")).Replace("LineAxle1=0", "LineAxle1=17").Replace("LineAxle2=0", "LineAxle2=17") _
             .Replace("X1=0", "X1=469").Replace("Y1=0", "Y1=600").Replace("X2=0", "X2=451.0168").Replace("Y2=0", "Y2=600")
         Const filename As String = "Y1001-01E01F000C0-001-Dispatcher.tr1"

@@ -57,7 +57,7 @@ Public Class TrainInfoTests
     ''' </summary>
     Private Shared Function OpenTrainInfo(ByRef map As fymmapdraw, Optional makeTrain As Func(Of Train, Train) = Nothing) As TrainInformationWindow
         StartUp()
-        Dim shipped As String = Path.Combine(ServerDir, "Trains", TrainFile)
+        Dim shipped As String = ShippedTrainFile(TrainFile)
         If makeTrain Is Nothing Then
             File.Copy(shipped, F.GameDataPaths.GetTrainFilepath(TrainFile))
         Else

@@ -30,9 +30,9 @@ Public Class TrainsInOutTests
     ''' </summary>
     Private Shared Function OpenWithInbound(Optional entryExit As Integer = 1) As fymmapdraw
         If entryExit = 1 Then
-            File.Copy(Path.Combine(ServerDir, "Trains", Inbound), F.GameDataPaths.GetTrainFilepath(Inbound))
+            File.Copy(ShippedTrainFile(Inbound), F.GameDataPaths.GetTrainFilepath(Inbound))
         Else
-            Dim trn As Train = LoadTrainFile.Load(Path.Combine(ServerDir, "Trains", Inbound), False, New GameTimer(), False, Nothing, Nothing).GetValue()
+            Dim trn As Train = LoadTrainFile.Load(ShippedTrainFile(Inbound), False, New GameTimer(), False, Nothing, Nothing).GetValue()
             trn.TSARID = "4-1-2"
             For Each v As Vehicle In trn
                 v.History.Add(New VehicleHistoryEntry(GameData.Maps(1004), HistoryEntryType.Departed, trn.Name, Date.Now, "Dispatcher", 1))
@@ -339,12 +339,49 @@ Public Class TrainsInOutTests
         Assert.Equal(File.ReadAllText(Path.Combine(F.GameDataPaths.YardsWagBackupDirPath, chosen)), File.ReadAllText(wagPath))
     End Sub
 
-    <Fact>
-    Public Sub WagBackedUpToTheServerRestoresFromIt()
-        StartUp()
+    ''' <summary>
+    ''' Online, with the player's map slots, as start-up leaves them for the server backup items.
+    ''' </summary>
+    Private Shared Sub GoOnline()
         F.isOfflineMode = False
         F.fileTransferManager = New FileTransferManager(F.logger)
         F.myMapsIDs = New Integer(GameData.AllMaps.Max(Function(m) CInt(m.ID)) - 1000) {}
+    End Sub
+
+    ''' <summary>
+    ''' Map > In-map data > Recover server backup, restoring the player's backup of a map.
+    ''' </summary>
+    Private Shared Sub RestoreServerBackup(mapID As String)
+        ClickMenu(Of WagRestoreFromServerForm)(Function(main) main.Map_InMapData_RecoverServerBackupToolStripMenuItem,
+                                               Sub(form)
+                                                   Dim maps As ListView = Find(Of ListView)(form, "ServerWagsListView")
+                                                   maps.Items.Cast(Of ListViewItem).Single(Function(item) item.Text.StartsWith(mapID)).Selected = True
+                                                   Find(Of Button)(form, "RestoreButton").PerformClick()
+                                               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RiversidesSortsComeFromItsYardmastersServerBackupAndNineOpensThem()
+        StartUp("TestPlayer")
+        GoOnline()
+        ' Yardmaster of Riverside alone, as FYMYMRR.zip has it.
+        F.StrYMaster = New String(10) {}
+        F.StrYMaster(1) = "TestPlayer"
+        RestoreServerBackup("1001")
+        Dim map As fymmapdraw = OpenMap(1001)
+        RunFrames(map, 1)
+        PressKey(map, Keys.D9)
+        Using sorts As SetSortsForm = Application.OpenForms.OfType(Of SetSortsForm)().Single()
+            Assert.Equal("Display set 1", Find(Of ComboBox)(sorts, "SortDisplaySetComboBox").SelectedItem)
+            sorts.Close()
+        End Using
+        map.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WagBackedUpToTheServerRestoresFromIt()
+        StartUp()
+        GoOnline()
         ' Yardmaster of Lakeview alone: the restore list stops at a map with no backup folder.
         F.StrYMaster(4) = Nothing
         OpenWithInbound().Close()
@@ -358,12 +395,7 @@ Public Class TrainsInOutTests
                                               Find(Of Button)(form, "Button1").PerformClick()
                                           End Sub)
         File.WriteAllText(wagPath, "")
-        ClickMenu(Of WagRestoreFromServerForm)(Function(main) main.Map_InMapData_RecoverServerBackupToolStripMenuItem,
-                                               Sub(form)
-                                                   Dim maps As ListView = Find(Of ListView)(form, "ServerWagsListView")
-                                                   maps.Items.Cast(Of ListViewItem).Single(Function(item) item.Text.StartsWith("1003")).Selected = True
-                                                   Find(Of Button)(form, "RestoreButton").PerformClick()
-                                               End Sub)
+        RestoreServerBackup("1003")
 
         Assert.Equal(wag, File.ReadAllText(wagPath))
     End Sub

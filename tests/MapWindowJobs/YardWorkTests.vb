@@ -167,7 +167,7 @@ Public Class YardWorkTests
     ''' </summary>
     Private Shared Function OpenWithInbound() As fymmapdraw
         Const trainFile As String = "Y1003-01E01F003C0-001-Dispatcher.trn"
-        File.Copy(Path.Combine(ServerDir, "Trains", trainFile), Path.Combine(F.GameDataPaths.TrainsDirPath, trainFile))
+        File.Copy(ShippedTrainFile(trainFile), Path.Combine(F.GameDataPaths.TrainsDirPath, trainFile))
         Dim map As fymmapdraw = OpenMap(1003)
         RunFrames(map, 2)
         WhenShown(Of InboundTrainsForm)(Sub(form) Find(Of Button)(form, "RunButton").PerformClick())
@@ -328,7 +328,7 @@ Public Class YardWorkTests
             RunFrames(map, 1)
             ' The shipped train (locomotive, two boxcars, covered hopper) stands on the approach
             ' heading west, locomotive first; A turns it to push the cars east at 5 mph.
-            Dim text As String = File.ReadAllText(Path.Combine(ServerDir, "Trains", "Y1003-01E01F003C0-001-Dispatcher.trn")).Replace("Speed=25:25", "Speed=0:0")
+            Dim text As String = File.ReadAllText(ShippedTrainFile("Y1003-01E01F003C0-001-Dispatcher.trn")).Replace("Speed=25:25", "Speed=0:0")
             Dim x As Single = 200
             text = Regex.Replace(text, "LineAxle1=0\r?\nX1=0\r?\nY1=0\r?\nD1=1\r?\nLineAxle2=0\r?\nX2=0\r?\nY2=0\r?\nD2=1",
                 Function(m)

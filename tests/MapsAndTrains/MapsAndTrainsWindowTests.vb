@@ -20,7 +20,7 @@ Public Class MapsAndTrainsWindowTests
         Dim config As String = Path.Combine(ServerDir, "ConfigFiles")
         ConfigFileReaders.ReadStates(Path.Combine(config, "FYMStates.ini"))
         ConfigFileReaders.ReadLocoCars6(Path.Combine(config, "FYMLocoCars6.ini"), GameData.CarTypes, F.strCarColor,
-                                        GameData.LocoTypes, New List(Of LocoColorData), GameData.CarOwnerLookup)
+                                        GameData.LocoTypes, F.locoColors, GameData.CarOwnerLookup)
         GameData.CarLoads = New CarLoadsManager(Path.Combine(config, "FYMCarLoads5.ini"))
         ConfigFileReaders.ReadYards(Path.Combine(config, "FYMYards.zip"), Path.Combine(config, "FYMYards3.zip"))
         GameData.Options.SetOption("Username", "Tester")
@@ -78,6 +78,10 @@ Public Class MapsAndTrainsWindowTests
             Click(window, "ServerListButton")
             Dim row As ListViewItem = Find(Of ListView)(window, "ServerTrainsListView").Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = name)
             Assert.Equal({name, "Sender", "Tester", "1003", "0"}, row.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text).ToArray())
+            ' The trains the server ships wait there packed too.
+            Dim names As IEnumerable(Of String) = Find(Of ListView)(window, "ServerTrainsListView").Items.Cast(Of ListViewItem)().Select(Function(i) i.Text)
+            Assert.Contains("Y1001-01E01F002C1-001-Dispatcher.zrn", names)
+            Assert.Contains("Y1003-01E01F003C0-001-Dispatcher.zrn", names)
         End Using
     End Sub
 
@@ -147,11 +151,6 @@ Public Class MapsAndTrainsWindowTests
     <Fact>
     Public Sub CreatedTrainAppearsSelectedInTheList()
         StartUp()
-        ' CreateTrainForm offers the thirteenth locomotive scheme first.
-        F.locoColors.Clear()
-        For i As Integer = 1 To 13
-            F.locoColors.Add(New LocoColorData With {.Name = "Scheme " & i, .Color1 = System.Drawing.Color.Black, .Color2 = System.Drawing.Color.Orange, .Color3 = System.Drawing.Color.Black})
-        Next
         F.defaultcarfiles = New String(256) {}
         Using window As MapsAndTrainsWindow = OpenWindow()
             Find(Of ListBox)(window, "MapsListBox").SelectedIndex = GameData.AssignedMaps.IndexOf(GameData.Maps(1003))
@@ -166,6 +165,22 @@ Public Class MapsAndTrainsWindowTests
             Assert.StartsWith("Y1003-01E01F000C0-", MapsAndTrainsWindow.newfile)
             Assert.True(File.Exists(F.GameDataPaths.GetTrainFilepath(MapsAndTrainsWindow.newfile)))
             Assert.Equal(MapsAndTrainsWindow.newfile, Find(Of ListBox)(window, "LocalTrainsListBox").SelectedItem)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TrainMonitorListsTheTrainsOfTheServersList()
+        StartUp()
+        Using window As MapsAndTrainsWindow = OpenWindow()
+            Dim rows As String() = Nothing
+            WhenShown(Of TrainMonitorForm)(Sub(form)
+                                               rows = Find(Of ListView)(form, "ListView1").Items.Cast(Of ListViewItem)().Select(
+                                                   Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToArray()
+                                               form.Close()
+                                           End Sub)
+            Click(window, "TrainMonitorButton")
+            Assert.Equal({"M-RIVLAK-04|M&T Server|15/12/2026|IN: Lakeview, 1003|IL: Riverside Yard, 1001|IL: Riverside Yard, 1001|IN: Lakeview, 1003|Dispatcher|20261215",
+                          "Grain Extra|M&T Server|15/12/2026|IL: Riverside Yard, 1001|IN: Lakeview, 1003|IN: Lakeview, 1003|IL: Riverside Yard, 1001|Dispatcher|20261215"}, rows)
         End Using
     End Sub
 
