@@ -31,7 +31,7 @@ Module Program
             Console.WriteLine("  listed: " & names(i) & " (" & sizes(i) & " bytes)")
         Next
 
-        Console.WriteLine("Recorded in trainfiles: " & fymfftp.mysqlTrainFileUpload(fileName, 0, DbServer, "trainfiles", DbName, DbUser, DbPassword, "01E00F000C1", player))
+        Console.WriteLine("Recorded in trainfiles: " & fymfftp.mysqlTrainFileUpload(fileName, 0, DbServer, "trainfiles", DbName, DbUser, DbPassword, fileName.Split("-"c)(1), player))
         Dim ids() As Integer = Nothing, yards() As Integer = Nothing, tnames() As String = Nothing, fnames() As String = Nothing
         Dim postdates() As String = Nothing, postto() As String = Nothing, postby() As String = Nothing, ok As Boolean
         fymfftp.getfilesfrommysql(DbServer, "trainfiles", DbName, DbUser, DbPassword, ids, yards, tnames, fnames, postdates, postto, postby, ok, player, True, 15)
@@ -45,7 +45,8 @@ Module Program
         If ids.Length > 0 Then
             Console.WriteLine("Moved to history: " & fymfftp.mysqlTrainFileDownload(fileName, 1, DbServer, "trainfiles", "trainhistory", ids(0), DbName, DbUser, DbPassword, tnames(0), player))
         End If
-        Console.WriteLine("Deleted on server: " & fymfftp.DeleteRemoteFile(FtpBase & fileName, FtpUser, FtpPassword))
+        Console.WriteLine("Renamed on server to done-" & fileName & ": " & fymfftp.RenameRemoteFile(FtpBase & fileName, "done-" & fileName, FtpUser, FtpPassword))
+        Console.WriteLine("Deleted on server: " & fymfftp.DeleteRemoteFile(FtpBase & "done-" & fileName, FtpUser, FtpPassword))
         Return 0
     End Function
 End Module

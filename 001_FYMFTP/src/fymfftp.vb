@@ -313,9 +313,10 @@ Public Class fymfftp
         Return False
     End Function
     'rename file from sever with strict error control
-    Public Shared Function RenameRemoteFile(ByVal strremote1 As String, ByVal struser As String, ByVal strpwd As String) As Boolean
+    Public Shared Function RenameRemoteFile(ByVal strremote1 As String, ByVal strnewname As String, ByVal struser As String, ByVal strpwd As String) As Boolean
 
         ' Uses the same ten-attempt, 100 ms retry loop as DeleteRemoteFile.
+        ' strnewname is the new name within strremote1's folder (or a path from the server's root).
         Dim cnterror As Integer
         Dim bolterror As Boolean = True
         Do While bolterror = True AndAlso cnterror < 10
@@ -324,6 +325,7 @@ Public Class fymfftp
                 Dim request As System.Net.FtpWebRequest = WebRequest.Create(strremote1)
                 request.Credentials = New NetworkCredential(struser, strpwd)
                 request.Method = System.Net.WebRequestMethods.Ftp.Rename
+                request.RenameTo = strnewname
 
                 Dim response As Net.FtpWebResponse = Nothing
 

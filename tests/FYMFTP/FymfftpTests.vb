@@ -15,10 +15,15 @@ Public Class FymfftpTests
         Return p
     End Function
 
-    Private Shared Function Scalar(sql As String) As Object
+    ' Runs sql with its parameters given as name/value pairs.
+    Private Shared Function Scalar(sql As String, ParamArray pairs() As Object) As Object
         Using con As New MySql.Data.MySqlClient.MySqlConnection("server=" & Db & "; user id=" & DbUser & "; password=" & DbPwd & "; database=" & DbName)
             con.Open()
-            Return New MySql.Data.MySqlClient.MySqlCommand(sql, con).ExecuteScalar()
+            Dim cmd As New MySql.Data.MySqlClient.MySqlCommand(sql, con)
+            For i As Integer = 0 To pairs.Length - 2 Step 2
+                cmd.Parameters.AddWithValue(pairs(i), pairs(i + 1))
+            Next
+            Return cmd.ExecuteScalar()
         End Using
     End Function
 
@@ -51,6 +56,19 @@ Public Class FymfftpTests
         Assert.True(fymfftp.DeleteRemoteFile(Ftp & name, User, Pwd))
         Assert.Equal(-550, fymfftp.getfilesize(Ftp & name, User, Pwd))
         Assert.False(fymfftp.DeleteRemoteFile(Ftp & name, User, Pwd))
+    End Sub
+
+    <Fact>
+    Public Sub RenameKeepsTheFileUnderItsNewName()
+        Dim name As String = Unique("rn-") & ".tr1", renamed As String = Unique("rn-") & ".tr1"
+        Assert.True(fymfftp.UploadFile(LocalFile(name, "x"), Ftp & name, User, Pwd))
+        ' The new name is taken within the old file's folder.
+        Assert.True(fymfftp.RenameRemoteFile(Ftp & name, renamed, User, Pwd))
+        Assert.Equal(-550, fymfftp.getfilesize(Ftp & name, User, Pwd))
+        Assert.Equal(1, fymfftp.getfilesize(Ftp & renamed, User, Pwd))
+        ' A missing file fails every try.
+        Assert.False(fymfftp.RenameRemoteFile(Ftp & name, renamed, User, Pwd))
+        fymfftp.DeleteRemoteFile(Ftp & renamed, User, Pwd)
     End Sub
 
     <Fact>
@@ -121,10 +139,10 @@ Public Class FymfftpTests
         Assert.True(ok)
         Assert.Contains(name, fnames)
 
-        Dim id As Integer = CInt(Scalar("SELECT id FROM trainfiles WHERE fname='" & name & "'"))
+        Dim id As Integer = CInt(Scalar("SELECT id FROM trainfiles WHERE fname=@fname", "@fname", name))
         Assert.True(fymfftp.mysqlTrainFileDownload(name, 1, Db, "trainfiles", "trainhistory", id, DbName, DbUser, DbPwd, "01E00F000C1", "Taker"))
-        Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM trainfiles WHERE fname='" & name & "'")))
-        Assert.Equal("Taker", Scalar("SELECT downby FROM trainhistory WHERE fname='" & name & "'"))
+        Assert.Equal(0L, CLng(Scalar("SELECT COUNT(*) FROM trainfiles WHERE fname=@fname", "@fname", name)))
+        Assert.Equal("Taker", Scalar("SELECT downby FROM trainhistory WHERE fname=@fname", "@fname", name))
         ' No row with that id any more.
         Assert.False(fymfftp.mysqlTrainFileDownload(name, 1, Db, "trainfiles", "trainhistory", id, DbName, DbUser, DbPwd, "01E00F000C1", "Taker"))
     End Sub
@@ -134,16 +152,16 @@ Public Class FymfftpTests
         Dim player As String = Unique("X")
         Dim name As String = "Y0103-02W-002-" & player & "-Sender.tr1"
         Assert.True(fymfftp.mysqlTrainFileUploadX(name, 0, Db, "trainfilesx", DbName, DbUser, DbPwd, "02W", "Sender", "TSAR7", "Maker", "Runner"))
-        Dim id As Integer = CInt(Scalar("SELECT id FROM trainfilesx WHERE fname='" & name & "'"))
+        Dim id As Integer = CInt(Scalar("SELECT id FROM trainfilesx WHERE fname=@fname", "@fname", name))
         Assert.True(fymfftp.mysqlTrainFileDownloadX(name, 1, Db, "trainfilesx", "trainhistoryx", id, DbName, DbUser, DbPwd, "02W", "Taker"))
-        Assert.Equal("TSAR7|Maker|Runner|Taker|" & player, Scalar("SELECT CONCAT_WS('|', tsar, tcreate, tplayer, downby, postto) FROM trainhistoryx WHERE fname='" & name & "'"))
+        Assert.Equal("TSAR7|Maker|Runner|Taker|" & player, Scalar("SELECT CONCAT_WS('|', tsar, tcreate, tplayer, downby, postto) FROM trainhistoryx WHERE fname=@fname", "@fname", name))
 
         Dim ended As String = Unique("Y0104-T-")
         Assert.True(fymfftp.mysqlTrainTerminateX(ended, 5, Db, "trainhistoryx", "Why", DbName, DbUser, DbPwd, "03E", "Ender", "TSAR8", "Maker", "Runner"))
-        Assert.Equal("104|03E|TSAR8|Ender|Why|5", Scalar("SELECT CONCAT_WS('|', yard, tname, tsar, downby, postto, status) FROM trainhistoryx WHERE fname='" & ended & "'"))
+        Assert.Equal("104|03E|TSAR8|Ender|Why|5", Scalar("SELECT CONCAT_WS('|', yard, tname, tsar, downby, postto, status) FROM trainhistoryx WHERE fname=@fname", "@fname", ended))
         Dim ended2 As String = Unique("Y0105-T-")
         Assert.True(fymfftp.mysqlTrainTerminate(ended2, 4, Db, "trainhistory", "Why", DbName, DbUser, DbPwd, "04E", "Ender"))
-        Assert.Equal("105|04E|Ender|Why|4", Scalar("SELECT CONCAT_WS('|', yard, tname, downby, postto, status) FROM trainhistory WHERE fname='" & ended2 & "'"))
+        Assert.Equal("105|04E|Ender|Why|4", Scalar("SELECT CONCAT_WS('|', yard, tname, downby, postto, status) FROM trainhistory WHERE fname=@fname", "@fname", ended2))
     End Sub
 
     <Fact>
@@ -159,33 +177,33 @@ Public Class FymfftpTests
     Public Sub TrainLogInsertsThenUpdatesByFileName()
         Dim name As String = "Y0106-05E-001-" & Unique("R") & "-Poster.tr1"
         Assert.True(fymfftp.mysqlTrainFileInsert(name, 0, Db, "trainlog", DbName, DbUser, DbPwd, "05E", "Nobody"))
-        Assert.Equal("106|05E||Poster|0-0-0|0", Scalar("SELECT CONCAT_WS('|', yard, tname, downby, postby, dodate, status) FROM trainlog WHERE fname='" & name & "'"))
+        Assert.Equal("106|05E||Poster|0-0-0|0", Scalar("SELECT CONCAT_WS('|', yard, tname, downby, postby, dodate, status) FROM trainlog WHERE fname=@fname", "@fname", name))
         ' A download updates the same row.
         Assert.True(fymfftp.mysqlTrainFileInsert(name, 1, Db, "trainlog", DbName, DbUser, DbPwd, "05E", "Taker"))
-        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM trainlog WHERE fname='" & name & "'")))
-        Assert.Equal("Taker|" & Now.Day & "-" & Now.Month & "-" & Now.Year & "|1", Scalar("SELECT CONCAT_WS('|', downby, dodate, status) FROM trainlog WHERE fname='" & name & "'"))
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM trainlog WHERE fname=@fname", "@fname", name)))
+        Assert.Equal("Taker|" & Now.Day & "-" & Now.Month & "-" & Now.Year & "|1", Scalar("SELECT CONCAT_WS('|', downby, dodate, status) FROM trainlog WHERE fname=@fname", "@fname", name))
     End Sub
 
     <Fact>
     Public Sub PlayerRowsAreCreatedThenShifted()
         Dim player As String = Unique("L")
         Assert.True(fymfftp.playerlogon(Db, "playerlogons", DbName, DbUser, DbPwd, 7, player))
-        Assert.Equal("7|0|", Scalar("SELECT CONCAT_WS('|', tnumber, pnumber, odate) FROM playerlogons WHERE pname='" & player & "'"))
-        Dim firstDate As String = CStr(Scalar("SELECT ldate FROM playerlogons WHERE pname='" & player & "'"))
+        Assert.Equal("7|0|", Scalar("SELECT CONCAT_WS('|', tnumber, pnumber, odate) FROM playerlogons WHERE pname=@pname", "@pname", player))
+        Dim firstDate As String = CStr(Scalar("SELECT ldate FROM playerlogons WHERE pname=@pname", "@pname", player))
         Assert.True(fymfftp.playerlogon(Db, "playerlogons", DbName, DbUser, DbPwd, 9, player))
-        Assert.Equal("9|7|" & firstDate, Scalar("SELECT CONCAT_WS('|', tnumber, pnumber, odate) FROM playerlogons WHERE pname='" & player & "'"))
-        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM playerlogons WHERE pname='" & player & "'")))
+        Assert.Equal("9|7|" & firstDate, Scalar("SELECT CONCAT_WS('|', tnumber, pnumber, odate) FROM playerlogons WHERE pname=@pname", "@pname", player))
+        Assert.Equal(1L, CLng(Scalar("SELECT COUNT(*) FROM playerlogons WHERE pname=@pname", "@pname", player)))
 
         Assert.True(fymfftp.playerCLA(Db, "playerclas", DbName, DbUser, DbPwd, player, "-O", "1.0.0", 1, 2, 3, 4))
         Assert.True(fymfftp.playerCLA(Db, "playerclas", DbName, DbUser, DbPwd, player, "-BNC", "1.0.1", 5, 6, 7, 8))
         ' The update changes the switches and version only.
-        Assert.Equal("-BNC|1.0.1|1|2|3|4", Scalar("SELECT CONCAT_WS('|', clas, version, i1, i2, i3, i4) FROM playerclas WHERE player='" & player & "'"))
+        Assert.Equal("-BNC|1.0.1|1|2|3|4", Scalar("SELECT CONCAT_WS('|', clas, version, i1, i2, i3, i4) FROM playerclas WHERE player=@player", "@player", player))
     End Sub
 
     <Fact>
     Public Sub OptionIsOnOnlyForStatusOne()
         Dim onPlayer As String = Unique("O"), offPlayer As String = Unique("O")
-        Scalar("INSERT INTO playeroptions (player, status) VALUES ('" & onPlayer & "', 1), ('" & offPlayer & "', 2)")
+        Scalar("INSERT INTO playeroptions (player, status) VALUES (@on, 1), (@off, 2)", "@on", onPlayer, "@off", offPlayer)
         Assert.True(fymfftp.mysqlcheckoption(Db, "playeroptions", DbName, DbUser, DbPwd, onPlayer))
         Assert.False(fymfftp.mysqlcheckoption(Db, "playeroptions", DbName, DbUser, DbPwd, offPlayer))
         Assert.False(fymfftp.mysqlcheckoption(Db, "playeroptions", DbName, DbUser, DbPwd, Unique("none")))
