@@ -47,6 +47,12 @@ Public Class ChatClientTests
             ' Both sides keep it for the map's last-five list, the sender's own copy included.
             Assert.Equal("Yard full, hold @rcv trains", receiver.GetLatestMessages(5).Last(Function(m) m.username = senderNick).message)
             Assert.Equal(senderNick, sender.GetLatestMessages(1).Single().username)
+            ' Spaces alone arrive as the colour alone: the server drops the trailing space.
+            sender.SendChatMessage("   ")
+            Assert.True(WaitFor(Function() got.Where(Function(m) m.username = senderNick).Count() = 2))
+            Dim blank = got.Last(Function(m) m.username = senderNick)
+            Assert.Equal("", blank.message)
+            Assert.Equal(newbieColour.ToArgb(), blank.messageColor.ToArgb())
         Finally
             sender.Disconnect()
             receiver.Disconnect()

@@ -285,6 +285,7 @@ Public Class TrainInfoTests
         Click(info, "FinishFormButton")
         Assert.Same(route, map.SelectedTrain.TSARRoute)
         Assert.Equal(backup.Name, map.SelectedTrain.Name)
+        Assert.Equal("Set out Lakeview cars on track 2", map.SelectedTrain.Description)
     End Sub
 
     <Fact>

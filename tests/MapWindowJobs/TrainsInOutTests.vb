@@ -330,6 +330,8 @@ Public Class TrainsInOutTests
         ClickMenu(Of WagRecoveryForm)(Function(main) main.Map_InMapData_RecoverLocalBackup_ToolStripMenuItem,
                                       Sub(form)
                                           Dim files As ListBox = Find(Of ListBox)(form, "FileListListBox")
+                                          ' Sizes in KB to two places, e.g. 2600 bytes as 2.53.
+                                          Assert.EndsWith(" ... " & Math.Floor(New FileInfo(wagPath).Length * 100 / 1024) / 100, files.Items(0).ToString())
                                           files.SelectedIndex = files.Items.Count - 1
                                           chosen = files.SelectedItem.ToString().Split(" "c)(0)
                                           DismissMessageBox()

@@ -210,6 +210,34 @@ Public Class YardWorkTests
     End Sub
 
     <Fact>
+    Public Sub DetectorSetupReadsBackWhatItSaved()
+        StartUp()
+        ' Each map's railroads, as start-up reads them from FYMYMRR.zip.
+        For Each map As MapData In GameData.AllMaps
+            map.AllRailroads.Add(map.Railroad)
+        Next
+        Dim setup As New HotboxSetupForm
+        setup.Show()
+        Dim maps As ListBox = Find(Of ListBox)(setup, "ListBox1")
+        Dim lakeview As Integer = maps.Items.Cast(Of Object).ToList().FindIndex(Function(item) item.ToString().Contains("1003"))
+        maps.SelectedIndex = lakeview
+        Find(Of ListBox)(setup, "ListBox2").SelectedItem = 2
+        Find(Of CheckBox)(setup, "CheckBox1").Checked = True
+        Find(Of Button)(setup, "Button2").PerformClick()
+        Find(Of Button)(setup, "Button4").PerformClick()
+        Dim detFile As String = Path.Combine(F.GameDataPaths.YardsDirPath, "1003det3.txt")
+        Dim saved As String() = File.ReadAllLines(detFile)
+        ' Selecting the map again reads the file back: temperature on, speed and Safety First off.
+        maps.SelectedIndex = If(lakeview = 0, 1, 0)
+        maps.SelectedIndex = lakeview
+        Find(Of ListBox)(setup, "ListBox2").SelectedItem = 2
+        Assert.Equal({True, False, False}, {"CheckBox1", "CheckBox2", "CheckBox5"}.Select(Function(box) Find(Of CheckBox)(setup, box).Checked))
+        Find(Of Button)(setup, "Button4").PerformClick()
+        Assert.Equal(saved, File.ReadAllLines(detFile))
+        setup.Close()
+    End Sub
+
+    <Fact>
     Public Sub ChatLineTypedOnTheMapIsSentAndShown()
         StartUp()
         Dim nick As String = "yw" & Guid.NewGuid().ToString("N").Substring(0, 8)
@@ -220,11 +248,18 @@ Public Class YardWorkTests
         Try
             Dim map As fymmapdraw = OpenMap(1003)
             PressKey(map, Keys.Control Or Keys.C)
-            For Each c As Char In Chr(3) & "hold 2"
-                GetType(Control).GetMethod("OnKeyPress", Flags).Invoke(map, {New KeyPressEventArgs(c)})
+            ' Ctrl+C, Backspace and Enter raise a key press of their own; the other editing keys don't.
+            For Each typed As Object In New Object() {Chr(3) & "hold 2xy", Keys.Back, Chr(8), Keys.Delete, Keys.Left, "XY",
+                                                      Keys.Home, "OK ", Keys.Right, Keys.End, "!", Keys.Enter, Chr(13)}
+                If TypeOf typed Is Keys Then
+                    PressKey(map, DirectCast(typed, Keys))
+                Else
+                    For Each c As Char In CStr(typed)
+                        GetType(Control).GetMethod("OnKeyPress", Flags).Invoke(map, {New KeyPressEventArgs(c)})
+                    Next
+                End If
             Next
-            PressKey(map, Keys.Enter)
-            Assert.Equal("{ " & nick & " } hold 2", F.sTextMessage(0))
+            Assert.Equal("{ " & nick & " } OK hold XY2!", F.sTextMessage(0))
             PressKey(map, Keys.Control Or Keys.C)
             Assert.False(F.boldispchat)
             map.Close()

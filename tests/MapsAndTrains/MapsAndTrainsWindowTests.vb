@@ -170,6 +170,25 @@ Public Class MapsAndTrainsWindowTests
     End Sub
 
     <Fact>
+    Public Sub MapULCompareFindsEachMapsOwnSidingsInItsYardFile()
+        MapWindowHarness.StartUp()
+        Using window As MapsAndTrainsWindow = OpenWindow()
+            For Each id As Integer In {1001, 1002, 1003}
+                Find(Of ListBox)(window, "MapsListBox").SelectedIndex = GameData.AssignedMaps.IndexOf(GameData.Maps(id))
+                Dim masks As String() = Nothing
+                WhenShown(Of MapULForm)(Sub(form)
+                                            Click(form, "CompareButton")
+                                            masks = {"TextBox1", "TextBox2", "TextBox3", "TextBox4"}.Select(Function(box) Find(Of TextBox)(form, box).Text).ToArray()
+                                            form.Close()
+                                        End Sub)
+                Click(window, "MapULButton")
+                ' Local load and unload masks, from the map's own sidings, match the server's.
+                Assert.Equal(masks.Take(2), masks.Skip(2))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OpeningAMapSetsWhatTheMapWindowLoadsAndClosingIsReported()
         StartUp()
         ' What the rest of start-up leaves for the map window: the setup files in the data

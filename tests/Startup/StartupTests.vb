@@ -215,6 +215,8 @@ Public Class StartupTests
             Assert.Equal(0, F.iMyMaps)
             Dim welcome = DirectCast(Member(form, "NewbieWelcomeForm"), Form)
             Assert.True(welcome.Visible)
+            DirectCast(Field(welcome, "OKButton"), Button).PerformClick()
+            Assert.False(welcome.Visible)
         Finally
             form.Dispose()
         End Try

@@ -16,7 +16,7 @@ Public Class ChatClient
 
     Public Const ChatChannel As String = "#FYM"
     Private Const TimeoutMs As Integer = 10000
-    Private Shared ReadOnly colourPrefix As New Text.RegularExpressions.Regex("^#([0-9A-Fa-f]{6}) ")
+    Private Shared ReadOnly colourPrefix As New Text.RegularExpressions.Regex("^#([0-9A-Fa-f]{6})( |$)")
 
     Public Event MessageReceived(ByVal sender As Object, ByVal messageInfo As ChatMessageInfo)
     Public Event UserLoggedOn(ByVal sender As Object, ByVal username As String)

@@ -74,10 +74,10 @@ Public Class HotboxSetupForm
                     ' The exit number must be 0 to 99 or the array stores below throw.
                     iexitnum = CInt(strsplit(0))
                     strRRteams(iexitnum) = strsplit(1)
-                    If versionline = strHBDetversion Then
+                    If versionline = hbversion Then
                         irepeat(iexitnum) = CInt(strsplit(2))
-                        ispeed(iexitnum) = CInt(strsplit(3))
-                        itemp(iexitnum) = CInt(strsplit(4))
+                        ispeed(iexitnum) = CInt(strsplit(4))
+                        itemp(iexitnum) = CInt(strsplit(3))
                         ilength(iexitnum) = CInt(strsplit(5))
                         isafe(iexitnum) = CInt(strsplit(6))
                         stroutput(iexitnum) = Line

@@ -75,7 +75,7 @@ Public Class MapULForm
                     tsct.AddMimOwner(parentMap.ID)  'in case there are no MIMs defined in the yard file
                 End If
 
-                If tsct.isOwnedByMIM(curMap.ID) Then Continue For
+                If Not tsct.isOwnedByMIM(curMap.ID) Then Continue For
 
                 If tsct.IsUnload Then
                     ' Bit i of ulMask stands for car TypeID i, so a mask of 48 (bits 4 and 5) adds

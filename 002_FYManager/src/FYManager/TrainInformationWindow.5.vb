@@ -253,6 +253,7 @@ Partial Public Class TrainInformationWindow
                 TextBox3.Text = ""
             End If
             TrainSymbolTextBox.Text = TrainInfoTrain.Name
+            DisplayNotes()
             RouteData()
             PopulateBlocksListView()
             PopulateListViewBox()

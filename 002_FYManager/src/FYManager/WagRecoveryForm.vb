@@ -68,12 +68,12 @@ Public Class WagRecoveryForm
         ' Size in KB, truncated to two decimals. For example, 2600 bytes gives 260000 \ 1024 =
         ' 253, shown as 2.53. Rows are later split on spaces to recover the file name, so file
         ' names must not contain spaces.
-        FileListListBox.Items.Add(currYardWagFile.Name & " ... " & currYardWagFile.LastWriteTime & " ... " & currYardWagFile.Length * 100 \ 1024 / 100)
+        FileListListBox.Items.Add(currYardWagFile.Name & " ... " & currYardWagFile.LastWriteTime & " ... " & (currYardWagFile.Length * 100 \ 1024) / 100)
 
         ' Backups are found by name prefix, so their names must start with the yard number.
         Dim backupFiles = yardsWagBackupDirectoryInfo.GetFiles(currentYardID & "*.wag")
         For Each bakWag In backupFiles
-            FileListListBox.Items.Add(bakWag.Name & " ... " & bakWag.LastWriteTime & " ... " & bakWag.Length * 100 \ 1024 / 100)
+            FileListListBox.Items.Add(bakWag.Name & " ... " & bakWag.LastWriteTime & " ... " & (bakWag.Length * 100 \ 1024) / 100)
         Next
     End Sub
 

@@ -41,7 +41,7 @@ Partial Public Class fymmapdraw
                     strxxx = strxxx.Remove(iPosition - 1, 1)
                 End If
 
-                bolctrlpressed = True
+                If e.KeyCode = Keys.Back Then bolctrlpressed = True
             ElseIf e.KeyCode = Keys.Left Then
                 'Move the NEXT character across BEFORE the cursor
                 'Note that, although the cursor is in front of the character, when you press Backspace or Delete, they remove the character BEFORE the cursor,
@@ -50,7 +50,6 @@ Partial Public Class fymmapdraw
                 'it was on remains - that end of the string is graphically the SECOND string
 
                 'If there is a character to move
-                bolctrlpressed = True
                 If iPosition > 0 Then
                     'Move the character adjacent the cursor to the back of the first visible string
                     strxxx1 = strxxx.Remove(0, iPosition - 1) & strxxx1
@@ -60,7 +59,6 @@ Partial Public Class fymmapdraw
             ElseIf e.KeyCode = Keys.Right Then
                 'Move the NEXT character across AFTER the cursor
                 'If there is a character to move
-                bolctrlpressed = True
                 If iPosition1 > 0 Then
                     'move the first character of the second string to the end of the first
                     strxxx = strxxx & strxxx1.Remove(1, iPosition1 - 1)
@@ -73,10 +71,8 @@ Partial Public Class fymmapdraw
                 ' Setting a half to Nothing is the same as emptying it, because & treats Nothing
                 ' as "" when the halves are joined again.
                 strxxx = Nothing
-                bolctrlpressed = True
             ElseIf e.KeyCode = Keys.End Then
                 'Move the cursor to the end - move the whole second string on to the end of the first string and clear that string
-                bolctrlpressed = True
                 strxxx &= strxxx1
                 strxxx1 = Nothing
             ElseIf e.KeyCode = Keys.Enter Then

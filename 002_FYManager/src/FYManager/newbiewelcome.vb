@@ -16,5 +16,9 @@ Public Class newbiewelcome
         WelcomeTextBox.Select(0, 0)
     End Sub
 
+    Private Sub OKButton_Click(sender As Object, e As EventArgs) Handles OKButton.Click
+        Close()
+    End Sub
+
 End Class
 End Namespace
