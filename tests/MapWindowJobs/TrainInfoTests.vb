@@ -41,7 +41,10 @@ Public Class TrainInfoTests
             list.Items(row).Selected = True
         Next
         ' The window enables its buttons from the selection events; let them all arrive first.
-        Application.DoEvents()
+        For i As Integer = 1 To 5
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Next
     End Sub
 
     Private Shared Sub Pick(form As Form, listName As String, text As String)
