@@ -12,14 +12,6 @@ Public Class DrivingTests
     ' Vehicle lengths of the shipped train: locomotive, two boxcars, covered hopper.
     Private Shared ReadOnly Lengths As Single() = {17.9832F, 18.288F, 18.288F, 18.288F}
 
-    Private Shared Function Field(map As fymmapdraw, name As String) As Object
-        Return GetType(fymmapdraw).GetField(name, Flags).GetValue(map)
-    End Function
-
-    Private Shared Function Trains(map As fymmapdraw) As Dictionary(Of Integer, Train)
-        Return DirectCast(Field(map, "Trains"), Dictionary(Of Integer, Train))
-    End Function
-
     ''' <summary>
     ''' The shipped train saved in place (.tr1), standing on one section of map 1003 with its
     ''' locomotive's front axle at frontX heading east, entered by Ctrl+Z as the
@@ -47,13 +39,6 @@ Public Class DrivingTests
         PressKey(map, Keys.Control Or Keys.Z)
         Return Trains(map).Values.Single(Function(t) Not before.Contains(t.ID))
     End Function
-
-    ''' <summary>
-    ''' A left click on a point of the map (the view unrotated, as it opens).
-    ''' </summary>
-    Private Shared Sub ClickWorld(map As fymmapdraw, x As Single, y As Single)
-        ClickAt(map, CInt(x - CInt(Field(map, "lefthook")) + GameViewForm.DrawWidth / 2), CInt(y - CInt(Field(map, "tophook")) + GameViewForm.DrawHeight / 2))
-    End Sub
 
     ' A failed test leaves no map window open for the next.
     Public Sub Dispose() Implements IDisposable.Dispose

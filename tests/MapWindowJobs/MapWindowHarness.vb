@@ -120,6 +120,24 @@ Public Module MapWindowHarness
     End Sub
 
     ''' <summary>
+    ''' A field of the map window, public or not.
+    ''' </summary>
+    Public Function Field(map As fymmapdraw, name As String) As Object
+        Return GetType(fymmapdraw).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(map)
+    End Function
+
+    Public Function Trains(map As fymmapdraw) As Dictionary(Of Integer, Train)
+        Return DirectCast(Field(map, "Trains"), Dictionary(Of Integer, Train))
+    End Function
+
+    ''' <summary>
+    ''' A left click on a point of the map (the view unrotated, as it opens).
+    ''' </summary>
+    Public Sub ClickWorld(map As fymmapdraw, x As Single, y As Single)
+        ClickAt(map, CInt(x - CInt(Field(map, "lefthook")) + GameViewForm.DrawWidth / 2), CInt(y - CInt(Field(map, "tophook")) + GameViewForm.DrawHeight / 2))
+    End Sub
+
+    ''' <summary>
     ''' A left click at a point of the window's client area.
     ''' </summary>
     Public Sub ClickAt(map As fymmapdraw, x As Integer, y As Integer, Optional button As MouseButtons = MouseButtons.Left)

@@ -10,14 +10,6 @@ Public Class SpecialTrackTests
     Implements IDisposable
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
-    Private Shared Function Field(map As fymmapdraw, name As String) As Object
-        Return GetType(fymmapdraw).GetField(name, Flags).GetValue(map)
-    End Function
-
-    Private Shared Function Trains(map As fymmapdraw) As Dictionary(Of Integer, Train)
-        Return DirectCast(Field(map, "Trains"), Dictionary(Of Integer, Train))
-    End Function
-
     ' A failed test leaves no map window open for the next.
     Public Sub Dispose() Implements IDisposable.Dispose
         For Each map As fymmapdraw In Application.OpenForms.OfType(Of fymmapdraw)().ToList()
@@ -49,7 +41,7 @@ Public Class SpecialTrackTests
                                                          refused = F.errnum
                                                          dialog.Close()
                                                      End Sub)
-        ClickAt(map, CInt(500 - CInt(Field(map, "lefthook")) + GameViewForm.DrawWidth / 2), CInt(680 - CInt(Field(map, "tophook")) + GameViewForm.DrawHeight / 2))
+        ClickWorld(map, 500, 680)
         guard.Stop()
         Assert.Equal(0, refused)
         ' 400 units of siding hold 27 bogies of 48 ft (14.63 units), laid from the lead's end.
@@ -74,7 +66,7 @@ Public Class SpecialTrackTests
         ' the turntable lead.
         For Each common As Integer In {1, 25}
             Dim sw As Switch = DirectCast(Field(map, "switches"), Dictionary(Of Integer, Switch)).Values.Single(Function(s) s.commonLeg.id = common)
-            ClickAt(map, CInt(sw.leverX1 - CInt(Field(map, "lefthook")) + GameViewForm.DrawWidth / 2), CInt(sw.leverY1 - CInt(Field(map, "tophook")) + GameViewForm.DrawHeight / 2))
+            ClickWorld(map, sw.leverX1, sw.leverY1)
             Assert.False(sw.IsNormal)
         Next
         WhenShown(Of InboundTrainsForm)(Sub(form) DirectCast(form.Controls.Find("RunButton", True).Single(), Button).PerformClick())

@@ -196,9 +196,7 @@ Public Class TrainsInOutTests
                                        form.Close()
                                    End Sub)
         Dim exitTrack As TrackSection = map.trackSections(map.mapExits(2).TrackSectionID)
-        Dim hook As Func(Of String, Integer) = Function(field) CInt(GetType(fymmapdraw).GetField(field, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(map))
-
-        ClickAt(map, CInt(exitTrack.MeanX - hook("lefthook") + map.DrawWidth / 2), CInt(exitTrack.MeanY - hook("tophook") + map.DrawHeight / 2))
+        ClickWorld(map, exitTrack.MeanX, exitTrack.MeanY)
 
         Assert.Equal({"2"}, listed.ToArray())
         ' Closed without Go: the window stays on Lakeview.

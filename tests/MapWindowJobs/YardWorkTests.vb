@@ -11,21 +11,21 @@ Imports FYManager
 Public Class YardWorkTests
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance
 
-    Private Shared Function Field(map As fymmapdraw, name As String) As Object
-        Return GetType(fymmapdraw).GetField(name, Flags).GetValue(map)
-    End Function
-
     Private Shared Function Find(Of T As Control)(form As Form, name As String) As T
         Return DirectCast(form.Controls.Find(name, True).Single(), T)
     End Function
 
     ''' <summary>
-    ''' Where a point of the yard is on the screen (the view unrotated, as it opens).
+    ''' The next colour picker shown answers colour (10, 20, 30).
     ''' </summary>
-    Private Shared Function ScreenPoint(map As fymmapdraw, x As Single, y As Single) As Point
-        Return New Point(CInt(x - CInt(Field(map, "lefthook")) + GameViewForm.DrawWidth / 2),
-                         CInt(y - CInt(Field(map, "tophook")) + GameViewForm.DrawHeight / 2))
-    End Function
+    Private Shared Sub AnswerColourPicker()
+        WhenShown(Of SortColorPicker)(Sub(picker)
+                                           Find(Of NumericUpDown)(picker, "RedNumericUpDown").Value = 10
+                                           Find(Of NumericUpDown)(picker, "GreenNumericUpDown").Value = 20
+                                           Find(Of NumericUpDown)(picker, "BlueNumericUpDown").Value = 30
+                                           Find(Of Button)(picker, "OKButton").PerformClick()
+                                       End Sub)
+    End Sub
 
     ''' <summary>
     ''' A click on a control panel button, the panel moved home first (F9); y is the button's
@@ -91,12 +91,7 @@ Public Class YardWorkTests
         StartUp()
         Dim map As fymmapdraw = OpenMap(1004)
         RunFrames(map, 1)
-        WhenShown(Of SortColorPicker)(Sub(picker)
-                                           Find(Of NumericUpDown)(picker, "RedNumericUpDown").Value = 10
-                                           Find(Of NumericUpDown)(picker, "GreenNumericUpDown").Value = 20
-                                           Find(Of NumericUpDown)(picker, "BlueNumericUpDown").Value = 30
-                                           Find(Of Button)(picker, "OKButton").PerformClick()
-                                       End Sub)
+        AnswerColourPicker()
         WhenShown(Of SetIMFiltersForm)(Sub(form)
                                             Find(Of ListView)(form, "SortDataListView").Items("1004").Selected = True
                                             Find(Of TextBox)(form, "TrainNameTextBox").Text = "Z-EAST"
@@ -140,8 +135,7 @@ Public Class YardWorkTests
         RunFrames(map, 1)
         Dim switches = DirectCast(Field(map, "switches"), Dictionary(Of Integer, Switch))
         Dim sw As Switch = switches.Values.Single()
-        Dim lever As Point = ScreenPoint(map, sw.leverX1, sw.leverY1)
-        ClickAt(map, lever.X, lever.Y)
+        ClickWorld(map, sw.leverX1, sw.leverY1)
         ' The click throws the switch to reverse while recording; A adds it, S saves the road.
         PressKey(map, Keys.A)
         PressKey(map, Keys.S)
@@ -289,12 +283,7 @@ Public Class YardWorkTests
         StartUp()
         Dim map As fymmapdraw = OpenMap(1003)
         RunFrames(map, 1)
-        WhenShown(Of SortColorPicker)(Sub(picker)
-                                           Find(Of NumericUpDown)(picker, "RedNumericUpDown").Value = 10
-                                           Find(Of NumericUpDown)(picker, "GreenNumericUpDown").Value = 20
-                                           Find(Of NumericUpDown)(picker, "BlueNumericUpDown").Value = 30
-                                           Find(Of Button)(picker, "OKButton").PerformClick()
-                                       End Sub)
+        AnswerColourPicker()
         PressKey(map, Keys.D9)
         Dim sorts As SetSortsForm = Application.OpenForms.OfType(Of SetSortsForm)().Single()
         Find(Of ListBox)(sorts, "SortListBox").SelectedIndex = 1
@@ -346,8 +335,7 @@ Public Class YardWorkTests
         RunFrames(map, 1)
         AddHumpTrack(map)
         Dim sw As Switch = DirectCast(Field(map, "switches"), Dictionary(Of Integer, Switch)).Values.Single(Function(s) s.commonLeg.id = 8)
-        Dim lever As Point = ScreenPoint(map, sw.leverX1, sw.leverY1)
-        ClickAt(map, lever.X, lever.Y)
+        ClickWorld(map, sw.leverX1, sw.leverY1)
         AddHumpTrack(map)
         map.Close()
         ' Track 1 (switch 8 to 9) takes sort 1, track 2 (to 10) sort 2.
