@@ -36,7 +36,8 @@ Public Module MapWindowHarness
         ConfigFileReaders.ReadLocoCars6(Path.Combine(config, "FYMLocoCars6.ini"), GameData.CarTypes, F.strCarColor,
                                         GameData.LocoTypes, F.locoColors, GameData.CarOwnerLookup)
         GameData.CarLoads = New CarLoadsManager(Path.Combine(config, "FYMCarLoads5.ini"))
-        ConfigFileReaders.ReadRepairs(Path.Combine(config, "FYMRepairs.json"))
+        ' No random damage: a car bad-ordered by chance would change what the windows allow.
+        GameData.RepairChances.Clear()
         ConfigFileReaders.ReadCarGroups(Path.Combine(config, "FYMCarGroups.json"))
         TSARUtil.TSARDirPath = Path.Combine(config, "TSARs")
         For Each map As MapData In GameData.AllMaps
