@@ -6,7 +6,6 @@ Imports FYMCommon
 <Collection("GameData")>
 Public Class TrackTests
 
-
     Private Class Yard
         Public Sections As Dictionary(Of Integer, TrackSection)
         Public Polygons As List(Of MIMPolygon)

@@ -42,9 +42,7 @@ Public Class DrivingTests
 
     ' A failed test leaves no map window open for the next.
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each map As fymmapdraw In Application.OpenForms.OfType(Of fymmapdraw)().ToList()
-            map.Close()
-        Next
+        CloseMapWindows()
     End Sub
 
     Private Shared Function OpenLakeview() As fymmapdraw

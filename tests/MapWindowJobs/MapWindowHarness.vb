@@ -121,6 +121,15 @@ Public Module MapWindowHarness
     End Sub
 
     ''' <summary>
+    ''' Closes the map windows left open.
+    ''' </summary>
+    Public Sub CloseMapWindows()
+        For Each map As fymmapdraw In Application.OpenForms.OfType(Of fymmapdraw)().ToList()
+            map.Close()
+        Next
+    End Sub
+
+    ''' <summary>
     ''' A field of the map window, public or not.
     ''' </summary>
     Public Function Field(map As fymmapdraw, name As String) As Object

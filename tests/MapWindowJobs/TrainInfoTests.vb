@@ -40,18 +40,12 @@ Public Class TrainInfoTests
         For Each row As Integer In rows
             list.Items(row).Selected = True
         Next
-        ' The window enables its buttons from the selection events; let them all arrive first.
-        For i As Integer = 1 To 5
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        Next
     End Sub
 
     Private Shared Sub Pick(form As Form, listName As String, text As String)
         Dim list As ListControl = Ctl(Of ListControl)(form, listName)
         Dim items As IEnumerable = If(TypeOf list Is ListBox, CType(DirectCast(list, ListBox).Items, IEnumerable), DirectCast(list, ComboBox).Items)
         list.SelectedIndex = items.Cast(Of Object)().ToList().FindIndex(Function(item) item.ToString().Contains(text))
-        Application.DoEvents()
     End Sub
 
     ''' <summary>

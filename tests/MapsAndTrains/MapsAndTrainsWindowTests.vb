@@ -8,7 +8,6 @@ Imports FYManager
 <Collection("GameData")>
 Public Class MapsAndTrainsWindowTests
 
-
     ''' <summary>
     ''' A fresh data folder and the state start-up leaves: the world, the player, the server.
     ''' </summary>
@@ -46,7 +45,6 @@ Public Class MapsAndTrainsWindowTests
     Private Shared Sub Click(parent As Control, name As String)
         Find(Of Button)(parent, name).PerformClick()
     End Sub
-
 
     Private Shared Function NewTrainName(player As String, extension As String) As String
         Return New TrainFilename With {.MapID = MapID.FromInt(1003), .ExitNumber = 1, .LocoCount = 1, .CarCount = 0, .CabooseCount = 0,

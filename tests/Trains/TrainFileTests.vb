@@ -6,7 +6,6 @@ Imports FYMCommon
 <Collection("GameData")>
 Public Class TrainFileTests
 
-
     Friend Shared Sub LoadWorld()
         Dim config As String = Path.Combine(ServerDir, "ConfigFiles")
         ConfigFileReaders.ReadStates(Path.Combine(config, "FYMStates.ini"))
