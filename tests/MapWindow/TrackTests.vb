@@ -116,6 +116,19 @@ Public Class TrackTests
     End Sub
 
     <Fact>
+    Public Sub AnAnonymousEndRunsOntoTheSectionNamingItAtThatPoint()
+        Dim ts As Dictionary(Of Integer, TrackSection) = ReadYard(1001).Sections
+        ' Turntable lead 16 as joining the table (17) leaves it: its end toward 29 is 0.
+        ts(16).SetConns(0, 0, 17, 0)
+        Assert.Equal(29, ts(16).GetNextEndA())
+        Assert.Equal(17, ts(16).GetNextAtOppositeEnd(ts(29)))
+        Assert.Equal(29, ts(16).GetNextAtOppositeEnd(ts(17)))
+        ' The table's far end is 0 too, but no section names the table there: a dead end.
+        ts(17).SetConns(16, 16, 0, 0)
+        Assert.Equal(17, ts(17).GetNextEndC())
+    End Sub
+
+    <Fact>
     Public Sub EncryptedYrdGivesNoTrackAndMissingLinesIsNoTrackData()
         Assert.False(LoadTrackData.IsYrdFileEncrypted("FYM Map Editor V4.0"))
         Assert.True(LoadTrackData.IsYrdFileEncrypted("#x0A7f3b"))

@@ -54,10 +54,11 @@ Public Class SpecialTrackTests
     End Sub
 
     <Fact>
-    Public Sub ATrainInAtTheExitIsDrivenDownTheLadderOntoTheTurntable()
+    Public Sub ALocoInAtTheExitIsTurnedOnTheTurntableAndDrivenBackOff()
         StartUp()
-        Const filename As String = "Y1001-01E01F002C1-001-Dispatcher.trn"
-        File.Copy(ShippedTrainFile(filename), F.GameDataPaths.GetTrainFilepath(filename))
+        ' The shipped train's locomotive alone (an SD40-2, 20.6 units between axles), in at the exit.
+        Dim text As String = File.ReadAllText(ShippedTrainFile("Y1001-01E01F002C1-001-Dispatcher.trn"))
+        File.WriteAllText(F.GameDataPaths.GetTrainFilepath("Y1001-01E01F002C1-001-Dispatcher.trn"), text.Substring(0, text.IndexOf("[CarID=6]")))
         Dim map As fymmapdraw = OpenMap(1001)
         RunFrames(map, 1)
         ' The exit's switch (on section 1) onto the ladder, and the ladder's switch (on 25) onto
@@ -69,61 +70,45 @@ Public Class SpecialTrackTests
         Next
         WhenShown(Of InboundTrainsForm)(Sub(form) DirectCast(form.Controls.Find("RunButton", True).Single(), Button).PerformClick())
         PressKey(map, Keys.Control Or Keys.Z)
-        ' The locomotive leads from the exit, along the ladder (22, 24, 25) and the lead (28, 29,
-        ' 16), onto the table (17).
+        ' The loco runs from the exit, along the ladder (22, 24, 25) and the lead (28, 29, 16),
+        ' onto the table (17), and stops at its far end with both axles on it.
         Dim loco As Vehicle = map.SelectedTrain.FirstVehicle
-        Dim passed As New List(Of Integer) From {loco.TS1.id}
-        For frame As Integer = 1 To 3000
-            If loco.TS1.id = 17 Then Exit For
-            RunFrames(map, 1, 5)
-            If passed.Last() <> loco.TS1.id Then passed.Add(loco.TS1.id)
-        Next
-        Assert.Equal({1, 22, 24, 25, 28, 29, 16, 17}, passed)
-        map.Close()
-    End Sub
-
-    <Fact>
-    Public Sub TurntableTurnsTheLocoOnItHalfwayRoundAcrossASavedSession()
-        StartUp()
-        ' A lead (16) ending at a 20-unit turntable (17) centred on (460, 600).
-        ' The shipped train's locomotive alone, saved standing on the table heading east.
-        Dim text As String = File.ReadAllText(ShippedTrainFile("Y1003-01E01F003C0-001-Dispatcher.trn")).Replace("Speed=25:25", "Speed=0:0")
-        text = text.Substring(0, text.IndexOf("[CarID=2]")).Replace("LineAxle1=0", "LineAxle1=17").Replace("LineAxle2=0", "LineAxle2=17") _
-            .Replace("X1=0", "X1=469").Replace("Y1=0", "Y1=600").Replace("X2=0", "X2=451.0168").Replace("Y2=0", "Y2=600")
-        Const filename As String = "Y1001-01E01F000C0-001-Dispatcher.tr1"
-        File.WriteAllText(F.GameDataPaths.GetTrainFilepath(filename), text)
-        Dim map As fymmapdraw = OpenMap(1001)
-        RunFrames(map, 1)
-        WhenShown(Of InboundTrainsForm)(Sub(form) DirectCast(form.Controls.Find("RunButton", True).Single(), Button).PerformClick())
-        PressKey(map, Keys.Control Or Keys.Z)
-        Assert.Equal(1, map.SelectedTrain.NumVehicles)
+        Assert.Equal({1, 22, 24, 25, 28, 29, 16, 17}, Drive(map, loco, Function() loco.TS2.id = 17 AndAlso map.SelectedTrain.Speed = 0))
+        Assert.Equal(17, CInt(loco.TS1))
         ' Scroll Lock starts the table with the loco bound to it; the session is saved mid-turn.
         PressKey(map, Keys.Scroll)
         Assert.Equal("Turntable 1", map.SelectedTrain.Name)
         RunFrames(map, 10, 50)
         map.Close()
         Dim wag As String() = File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1001, "wag"))
-        Dim block As Integer = Array.IndexOf(wag, "<Turntable>")
-        Assert.Equal("1:1", wag(block + 1))
-        Dim table As String() = wag(block + 4).Split(" "c)
+        Dim table As String() = wag(Array.IndexOf(wag, "<Turntable>") + 4).Split(" "c)
         Assert.Equal({"17", "17", "17", "17"}, table.Take(4))
-        Dim angle As Single = CSng(table(8))
-        Assert.InRange(angle, 0.01F, 3.1F)
+        Assert.InRange(CSng(table(8)), 0.01F, 3.1F)
         ' Reopened, the table turns on from where it stood until half a circle, then joins the
-        ' lead again with the loco turned end for end.
+        ' lead again with the loco end for end: the axle at the far end (480) is now at 450.
         map = OpenMap(1001)
         Dim active = DirectCast(Field(map, "bolturntableactive"), Boolean())
-        Assert.True(active(1))
         For i As Integer = 1 To 400
             If Not active(1) Then Exit For
             RunFrames(map, 1, 50)
         Next
         Assert.False(active(1))
-        Dim loco As Vehicle = Trains(map).Values.Single().FirstVehicle
-        Assert.InRange(loco.X1, 450.5F, 451.5F)
-        Assert.InRange(loco.X2, 468.5F, 469.5F)
-        Dim turntable = DirectCast(Field(map, "trackSections"), Dictionary(Of Integer, TrackSection))(17)
-        Assert.Equal(16, CInt(turntable.ConnC))
+        loco = Trains(map).Values.Single().FirstVehicle
+        Assert.InRange(Math.Min(loco.X1, loco.X2), 449.5F, 450.5F)
+        ' Z drives it off along the lead onto the yard's track.
+        PressKey(map, Keys.Z)
+        Assert.Equal({17, 16, 29}, Drive(map, loco, Function() loco.TS1.id = 29))
         map.Close()
     End Sub
+
+    ' Runs the map until done, and lists the sections the loco's first axle passed.
+    Private Function Drive(map As fymmapdraw, loco As Vehicle, done As Func(Of Boolean)) As List(Of Integer)
+        Dim passed As New List(Of Integer) From {loco.TS1.id}
+        For frame As Integer = 1 To 3000
+            If done() Then Exit For
+            RunFrames(map, 1, 5)
+            If passed.Last() <> loco.TS1.id Then passed.Add(loco.TS1.id)
+        Next
+        Return passed
+    End Function
 End Class

@@ -295,18 +295,25 @@ Partial Public Class TrackSection
 
     ''' <summary>
     ''' The section a train leaving by end A runs onto: the switch's active leg at a switch end,
-    ''' this section's own ID at a dead end.
+    ''' this section's own ID at a dead end. An anonymous end (0 on both links, as a turntable
+    ''' lead's far end is left) runs onto the section that names this one at an end on its point.
     ''' </summary>
     Public Function GetNextEndA() As Integer
-        Return GetNextSection(switchEndA, connAID, connBID)
+        Return GetNextSection(switchEndA, connAID, connBID, X1, Y1)
     End Function
     Public Function GetNextEndC() As Integer
-        Return GetNextSection(switchEndC, connCID, connDID)
+        Return GetNextSection(switchEndC, connCID, connDID, X2, Y2)
     End Function
-    Private Function GetNextSection(sw As Switch, first As Integer, second As Integer) As Integer
+    Private Function GetNextSection(sw As Switch, first As Integer, second As Integer, x As Single, y As Single) As Integer
         If sw IsNot Nothing AndAlso first <> second AndAlso IsJoined(first) AndAlso IsJoined(second) Then Return sw.GetActiveLeg.id
         If IsJoined(first) Then Return first
         If IsJoined(second) Then Return second
+        If first = 0 AndAlso second = 0 AndAlso owner IsNot Nothing Then
+            For Each ts As TrackSection In owner.Values
+                If ts.X1 = x AndAlso ts.Y1 = y AndAlso (ts.connAID = id OrElse ts.connBID = id) Then Return ts.id
+                If ts.X2 = x AndAlso ts.Y2 = y AndAlso (ts.connCID = id OrElse ts.connDID = id) Then Return ts.id
+            Next
+        End If
         Return id
     End Function
 
@@ -314,7 +321,7 @@ Partial Public Class TrackSection
     ''' Entered from fromSection: the next section at the other end.
     ''' </summary>
     Public Function GetNextAtOppositeEnd(fromSection As TrackSection) As Integer
-        If fromSection = connAID OrElse fromSection = connBID Then Return GetNextEndC()
+        If fromSection = connAID OrElse fromSection = connBID OrElse fromSection = GetNextEndA() Then Return GetNextEndC()
         Return GetNextEndA()
     End Function
 
