@@ -93,6 +93,31 @@ Public Class TrainsInOutTests
     End Sub
 
     <Fact>
+    Public Sub EachInboundTrainPickedIsTheOneShownAndRun()
+        StartUp()
+        ' Two trains of one name, then one of another.
+        Dim named As Func(Of String, String) = Function(id) Inbound.Replace("-001-", "-" & id & "-")
+        Dim text As String = File.ReadAllText(ShippedTrainFile(Inbound))
+        File.WriteAllText(F.GameDataPaths.GetTrainFilepath(named("001")), text)
+        File.WriteAllText(F.GameDataPaths.GetTrainFilepath(named("002")), text)
+        File.WriteAllText(F.GameDataPaths.GetTrainFilepath(named("003")), text.Replace("TrainName=M-RIVLAK-04", "TrainName=Grain Extra"))
+        Dim map As fymmapdraw = OpenMap(1003)
+        Dim shown As New List(Of String)
+        WhenShown(Of InboundTrainsForm)(Sub(form)
+                                            For Each pick As Integer In {1, 2, 1}
+                                                Find(Of ListBox)(form, "InboundTrainsListBox").SelectedIndex = pick
+                                                shown.Add(Find(Of Label)(form, "InboundFilenameLabel").Text)
+                                            Next
+                                            Find(Of Button)(form, "RunButton").PerformClick()
+                                        End Sub)
+        PressKey(map, Keys.Control Or Keys.Z)
+        Assert.Equal({"002", "003", "002"}.Select(Function(id) "File: " & named(id)), shown)
+        ' The train run is the one picked: its file has left the inbounds.
+        Assert.Equal({named("001"), named("003")}, Directory.GetFiles(F.GameDataPaths.TrainsDirPath, "Y1003-*").Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
+        map.Close()
+    End Sub
+
+    <Fact>
     Public Sub TrainReachingAnExitRidesOnToTheNextMap()
         StartUp()
         Dim map As fymmapdraw = OpenWithInbound(2)

@@ -327,6 +327,31 @@ Public Class YardWorkTests
     End Sub
 
     <Fact>
+    Public Sub NewHumpYardsSortPutOnItsHumpTrackIsSaved()
+        StartUp()
+        Dim map As fymmapdraw = OpenMap(1001)
+        Try
+            ' A hump yard with no sort files yet: its first hump track set up, 9 opens Set Sorts.
+            RunFrames(map, 1)
+            AddHumpTrack(map)
+            PressKey(map, Keys.D9)
+            Dim sorts As SetSortsForm = Application.OpenForms.OfType(Of SetSortsForm)().Single()
+            Find(Of ComboBox)(sorts, "SpecialComboBox").SelectedIndex = 2    ' sort 1 takes "Others"
+            Find(Of TabControl)(sorts, "TabControl1").SelectedIndex = 2       ' Hump Tracks: track 1 takes sort 1
+            Dim grid As DataGridView = Find(Of DataGridView)(sorts, "HumpTracksDataGridView")
+            grid.CurrentCell = grid.Rows(0).Cells(0)
+            DirectCast(grid.EditingControl, ComboBox).SelectedItem = "Sort #1"
+            grid.EndEdit()
+            Find(Of Button)(sorts, "OKButton").PerformClick()
+            Application.DoEvents()
+            Assert.Equal("1:62:", File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1001, "set"))(3))
+            Assert.Equal("1:1:0:0:0:0:8:9:10:0", File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1001, "swt"))(3))
+        Finally
+            map.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CarsPushedOverTheCrestAreCutAndSwitchedToTheirSortTracks()
         StartUp()
         ' Sort 1 takes boxcars (car type 4), sort 2 covered hoppers (7).

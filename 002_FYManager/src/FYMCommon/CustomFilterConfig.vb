@@ -40,6 +40,18 @@ Public Class CustomFilterConfig
     Public filters As New Dictionary(Of Integer, CustomFilter)
     Public displaySets As New Dictionary(Of String, SortDisplaySet)
 
+    ''' <summary>
+    ''' As a new yard's files start: 250 empty sorts named "Sort #n" and one active display set of
+    ''' sorts 1 to 250. LoadFromFile replaces both.
+    ''' </summary>
+    Public Sub New()
+        CreateNewDisplaySet("Display set 1")
+        For i As Integer = 1 To 250
+            filters(i) = New CustomFilter With {.filterID = i, .name = "Sort #" & i}
+            AddFilterToDisplaySet("Display set 1", i)
+        Next
+    End Sub
+
     Public ReadOnly Property numFilters As Integer
         Get
             Return filters.Count

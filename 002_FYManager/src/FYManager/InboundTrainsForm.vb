@@ -803,15 +803,16 @@ Public Class InboundTrainsForm
     End Function
 
     ''' <summary>
-    ''' Setting the flag makes the next UpdateDisplayedTrain call return at once, so if replacing
-    ''' the list entry raises a selection change, the train is not reloaded from its file over the
-    ''' new name. Needs a loaded train and a selected entry.
+    ''' The flag, set only while the list entry is replaced, makes UpdateDisplayedTrain return at
+    ''' once, so if the replacement raises a selection change, the train is not reloaded from its
+    ''' file over the new name. Needs a loaded train and a selected entry.
     ''' </summary>
     Private Sub TrainNameTextBox_TextChanged(sender As Object, e As EventArgs) Handles TrainNameTextBox.TextChanged
         bolfirsttime = True
         selectedTrain.Name = TrainNameTextBox.Text
         ' Replaces the InboundTrain entry with a plain string.
         InboundTrainsListBox.Items(InboundTrainsListBox.SelectedIndex) = selectedTrain.Name
+        bolfirsttime = False
     End Sub
 
     Private Sub QuitButton_Click(sender As Object, e As EventArgs) Handles QuitButton.Click
