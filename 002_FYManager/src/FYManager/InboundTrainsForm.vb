@@ -803,9 +803,9 @@ Public Class InboundTrainsForm
     End Function
 
     ''' <summary>
-    ''' The flag, set only while the list entry is replaced, makes UpdateDisplayedTrain return at
-    ''' once, so if the replacement raises a selection change, the train is not reloaded from its
-    ''' file over the new name. Needs a loaded train and a selected entry.
+    ''' Setting the flag makes the next UpdateDisplayedTrain call return at once, so if replacing
+    ''' the list entry raises a selection change, the train is not reloaded from its file over the
+    ''' new name. Needs a loaded train and a selected entry.
     ''' </summary>
     Private Sub TrainNameTextBox_TextChanged(sender As Object, e As EventArgs) Handles TrainNameTextBox.TextChanged
         bolfirsttime = True

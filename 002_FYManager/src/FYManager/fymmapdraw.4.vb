@@ -260,7 +260,7 @@ Partial Public Class fymmapdraw
             End If
         Else
             humpTrackConfig = Nothing   'sentinel in case the file doesn't exist
-            ' With no set file, a new config is used, so the sort managers below are still
+            ' With no set file, an empty config is used, so the sort managers below are still
             ' created.
             customFilterConfig = New CustomFilterConfig()
 
