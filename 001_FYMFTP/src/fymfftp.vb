@@ -301,6 +301,7 @@ Public Class fymfftp
                 Dim response As Net.FtpWebResponse = Nothing
 
                 response = request.GetResponse
+                response.Close()
                 Return True
 
 
@@ -353,6 +354,7 @@ Public Class fymfftp
         Dim counter As Integer = 0
         Do While keepTrying AndAlso (counter < 3)
             Try
+                listFiles.Clear()
                 filenames.Clear()
                 filesizes.Clear()
                 modifiedDates.Clear()
@@ -369,7 +371,7 @@ Public Class fymfftp
 
                 ' parse the results into our data lists
                 Dim listRegEx As String = _
-                    "^([\w-]+)\s+(\d+)\s+(\w+)\s+(\w+)\s+(\d+)\s+(\w+\s+\d+\s+\d+|\w+\s+\d+\s+\d+:\d+)\s+(.+)$"
+                    "^([\w-]+)\s+(\d+)\s+(\S+)\s+(\S+)\s+(\d+)\s+(\w+\s+\d+\s+\d+|\w+\s+\d+\s+\d+:\d+)\s+(.+)$"
 
                 ' date formats returned by FTP
                 Dim dateFormat1() As String = {"MMM dd HH:mm", "MMM dd H:mm", _
@@ -380,14 +382,22 @@ Public Class fymfftp
                 ' name. The name group takes the rest of the line, so names with spaces stay
                 ' whole.
                 Dim reg As New Regex(listRegEx)
-                Do While Not readStream.EndOfStream
-                    listFiles.Add(readStream.ReadLine)
-                Loop
+                Try
+                    Do While Not readStream.EndOfStream
+                        listFiles.Add(readStream.ReadLine)
+                    Loop
+                Finally
+                    readStream.Close()
+                    response.Close()
+                End Try
                 keepTrying = False
                 For Each item As String In listFiles
+                    If item.StartsWith("total ") Then
+                        Continue For
+                    End If
                     ' parse the line into our data values
                     Dim aMatch As Match = reg.Match(item)
-                    ' Every line must match. For a line that does not, group 5 is empty, CLng
+                    ' Every line other than a total line must match. For a line that does not, group 5 is empty, CLng
                     ' throws, and the whole attempt counts as a failure.
                     Dim fileSize As Long = CLng(aMatch.Groups(5).Value)
                     Dim modifiedDate As DateTime
@@ -576,9 +586,11 @@ Public Class fymfftp
                 Catch theerror As Exception
                     mysqlReader.Close()
                     myerror = theerror
+                    icnt = 0
                     ic += 1
                 End Try
             Loop While bolterror2 AndAlso (ic < 4)
+            mysqlCon.Close()
 
         Catch myserror As Exception
             mysqlCon.Close()
@@ -638,6 +650,7 @@ Public Class fymfftp
             Return True
 
         Catch myserror As Exception
+            mysqlCon.Close()
             Return False
         End Try
 
@@ -694,6 +707,7 @@ Public Class fymfftp
             Return True
 
         Catch myserror As Exception
+            mysqlCon.Close()
             Return False
         End Try
 
@@ -776,6 +790,7 @@ Public Class fymfftp
             Return True
 
         Catch myserror As Exception
+            mysqlCon.Close()
             Return False
         End Try
 
@@ -858,6 +873,7 @@ Public Class fymfftp
             Return True
 
         Catch myserror As Exception
+            mysqlCon.Close()
             Return False
         End Try
 
@@ -898,12 +914,10 @@ Public Class fymfftp
             End If
 
             mysqlReader.Close()
-            ' The date comes from local Date.Now, but the time is the second space-separated token
-            ' of the UTC time in the current culture's format, so near midnight the two can
-            ' disagree. Under a format like "M/d/yyyy h:mm:ss tt" that token is "h:mm:ss", and the
-            ' AM/PM marker is dropped.
-            Dim stime() As String = DateTime.Now.ToUniversalTime.ToString.Split(" ")
-            strtime = DateTime.Now.Day & "-" & DateTime.Now.Month & "-" & DateTime.Now.Year & " " & stime(1)
+            ' The date and the time both come from the same UTC moment, with the time written in
+            ' 24-hour form whatever the current culture is.
+            Dim stime As DateTime = DateTime.Now.ToUniversalTime
+            strtime = stime.Day & "-" & stime.Month & "-" & stime.Year & " " & stime.ToString("HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
             mysqlCommand.Parameters.Clear()
             ' idvalue stays 0 when no row matched, so 0 means a new player. On insert itnumber is
             ' still 0 and odate is the empty string.
@@ -927,6 +941,7 @@ Public Class fymfftp
             Return True
 
         Catch myserror As Exception
+            mysqlCon.Close()
             Return False
         End Try
 
@@ -966,9 +981,9 @@ Public Class fymfftp
             End If
 
             mysqlReader.Close()
-            ' Uses the same local date plus UTC time token as playerlogon.
-            Dim stime() As String = DateTime.Now.ToUniversalTime.ToString.Split(" ")
-            Dim strtime2 As String = DateTime.Now.Day & "-" & DateTime.Now.Month & "-" & DateTime.Now.Year & " " & stime(1)
+            ' Uses the same UTC date and time as playerlogon.
+            Dim stime As DateTime = DateTime.Now.ToUniversalTime
+            Dim strtime2 As String = stime.Day & "-" & stime.Month & "-" & stime.Year & " " & stime.ToString("HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
             mysqlCommand.Parameters.Clear()
             If idvalue = 0 Then
 
@@ -993,6 +1008,7 @@ Public Class fymfftp
             Return True
 
         Catch myserror As Exception
+            mysqlCon.Close()
             Return False
         End Try
 
@@ -1041,6 +1057,7 @@ Public Class fymfftp
                 Return False
             End If
         Catch myserror As Exception
+            mysqlCon.Close()
             Return False
         End Try
     End Function
@@ -1148,6 +1165,7 @@ Public Class fymfftp
             Return True
 
         Catch myserror As Exception
+            mysqlCon.Close()
             Return False
         End Try
 
@@ -1202,6 +1220,7 @@ Public Class fymfftp
             Return True
 
         Catch myserror As Exception
+            mysqlCon.Close()
             Return False
         End Try
 
@@ -1258,6 +1277,7 @@ Public Class fymfftp
             Return True
 
         Catch myserror As Exception
+            mysqlCon.Close()
             Return False
         End Try
 
