@@ -28,9 +28,9 @@ Public Module FYMConstants
     Public Const FEET_TO_METERS As Single = 0.3048
     ''' <summary>
     ''' Converting feet to miles takes both constants: 5280 ft × 0.3048 = 1609.344 m, and ×
-    ''' 0.000621372683 gives 1.0 mile.
+    ''' 0.000621371192 gives 1.0 mile.
     ''' </summary>
-    Public Const METERS_TO_MILES As Single = 0.000621372683213357
+    Public Const METERS_TO_MILES As Single = 0.000621371192237334
 
     'Used for MIM's template
     Public Const YM_MAP_AVAILABLE_SUFFIX As String = "*"
