@@ -152,14 +152,13 @@ Public Class ConnectionMapDownloadForm
         'conndates(ID) must be reset for ID of map downloaded w/o initializing ConnectionMaps
         Dim imapid As Integer
         For imapid = 1 To F.inumcmaps
-            'filenames are unique; check filename with startswith()
+            'filenames are unique; check filename for an exact match
             'should return only one id
-            If Me.strremotefile.StartsWith(F.connMapFilenames(F.connMapTitles(imapid - 1))) Then
+            If String.Equals(Me.strremotefile, F.connMapFilenames(F.connMapTitles(imapid - 1))) Then
                 F.iconnfiles(imapid) = 1
                 ' After a refresh, this local write time is compared with remotedate. If the
                 ' file's timestamp is older than the server date, the map stays out of date.
                 F.conndates(imapid) = System.IO.File.GetLastWriteTime(PNGfile)
-                imapid = F.inumcmaps
                 Exit For
             End If
         Next
