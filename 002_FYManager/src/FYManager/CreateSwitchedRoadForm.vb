@@ -15,9 +15,9 @@ Public Class CreateSwitchedRoadForm
         Me.Close()
     End Sub
     Private Sub OKButton_Click(sender As System.Object, e As System.EventArgs) Handles OKButton.Click
-        If IsNothing(FromTextBox.Text) Or (FromTextBox.Text.Contains(":")) Then
+        If IsNothing(FromTextBox.Text) Or FromTextBox.Text = "" Or (FromTextBox.Text.Contains(":")) Then
             F_FYMMapDraw.createNewSwitchedRoad = False
-        ElseIf IsNothing(ToTextBox.Text) Or (ToTextBox.Text.Contains(":")) Then
+        ElseIf IsNothing(ToTextBox.Text) Or ToTextBox.Text = "" Or (ToTextBox.Text.Contains(":")) Then
             F_FYMMapDraw.createNewSwitchedRoad = False
         Else
             F_FYMMapDraw.createNewSwitchedRoad = True
@@ -26,8 +26,8 @@ Public Class CreateSwitchedRoadForm
     End Sub
 
     Private Sub CheckTextOK(ByVal text As String)
-        ' Each box passes only its own text, so OK follows whichever box changed last.
-        If IsNothing(text) Or text = "" Or (text.Contains(":")) Then
+        ' Each box passes its own text; both boxes must hold valid text before OK is enabled.
+        If IsNothing(text) Or text = "" Or (text.Contains(":")) Or FromTextBox.Text = "" Or FromTextBox.Text.Contains(":") Or ToTextBox.Text = "" Or ToTextBox.Text.Contains(":") Then
             OKButton.Enabled = False
         Else
             OKButton.Enabled = True
