@@ -129,6 +129,7 @@ Public Class CreateTrainForm
         Dim ierr As ErrorText
         Try
             inumcars = CInt(CarsNumberTextBox.Text)
+            If inumcars < 0 Then Throw New InvalidCastException()
             If inumcars > 500 Then
                 Dim newer As New ErrorText()
                 F.errnum = 99300
@@ -137,7 +138,7 @@ Public Class CreateTrainForm
                 CarsNumberTextBox.Text = "0"
                 Return
             End If
-        Catch ex As InvalidCastException
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
             'An exception has occurred, so this is invalid data
             Dim newer As New ErrorText()
             F.errnum = 9315
@@ -148,6 +149,7 @@ Public Class CreateTrainForm
         End Try
         Try
             inumloc = CInt(NumEnginesTextBox.Text)
+            If inumloc < 0 Then Throw New InvalidCastException()
             If inumloc > 30 Then
                 Dim newer As New ErrorText()
                 F.errnum = 99400
@@ -156,7 +158,7 @@ Public Class CreateTrainForm
                 NumEnginesTextBox.Text = "0"
                 Return
             End If
-        Catch ex As InvalidCastException
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
             'An exception has occurred, so this is invalid data
             Dim newer As New ErrorText()
             F.errnum = 9305
@@ -580,7 +582,7 @@ Public Class CreateTrainForm
             ' Zero engines leave the preview blank. Non-numeric text makes CInt throw
             ' InvalidCastException, which also leaves it blank.
             If CInt(NumEnginesTextBox.Text) = 0 Then Return
-        Catch ex As InvalidCastException
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
             'do nothing, as wrong value will be caught elsewhere
             Return
         End Try
@@ -661,6 +663,11 @@ Public Class CreateTrainForm
             e.Graphics.DrawLine(usecol, locoAxlx3, locoCenY, locoNoseHoodX1, locoCenY)
             e.Graphics.DrawLine(tacol, locoShortHoodX1, locoCenY, locoAxlx4, locoCenY)
         End If
+        bxcol.Dispose()
+        sucol.Dispose()
+        hncol.Dispose()
+        usecol.Dispose()
+        tacol.Dispose()
 
     End Sub
 
@@ -718,6 +725,10 @@ Public Class CreateTrainForm
         e.Graphics.DrawLine(hncol, cboxlax3, ceny - 1, cboxlax4, ceny - 1)
 
         e.Graphics.DrawLine(usecol, cabsdh, ceny, cablnsd, ceny)
+        bxcol.Dispose()
+        sucol.Dispose()
+        hncol.Dispose()
+        usecol.Dispose()
     End Sub
 
     Private Sub CabooseComboBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CabooseComboBox.SelectedIndexChanged
@@ -789,7 +800,7 @@ Public Class CreateTrainForm
         OpenFD.Title = "Select File"
         OpenFD.Filter = "Car Mark Files(*.CMF)|*.CMF"
         OpenFD.FileName = CarMarksFilenameButton.Text + ".CMF"
-        OpenFD.ShowDialog(Me)
+        If OpenFD.ShowDialog(Me) <> System.Windows.Forms.DialogResult.OK Then Return
         strfilename = OpenFD.FileName
         checkifsamecar()
 
