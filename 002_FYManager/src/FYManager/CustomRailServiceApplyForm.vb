@@ -56,7 +56,7 @@ Public Class CustomRailServiceApplyForm
             errtext = "Invalid Unit type selected on Train Information form. Engines, Caboose and Passenger cars are not valid selections"
             e1.ShowDialog(Me)
             Me.Close()
-        ElseIf ixcnt(TrainInformationWindow.crsCarType.ParentTypeID - 1) = 0 Then
+        ElseIf ixcnt(TrainInformationWindow.crsCarType.TypeID - 1) = 0 Then
             Dim e1 As New ErrorText
             errnum = 80300
             errtext = "No CRS Data found for selected car type. Either enter suitable data or select a different car type."
@@ -137,7 +137,7 @@ Public Class CustomRailServiceApplyForm
                 xdest = CInt(GameData.Maps(iyardnload(xc, XX)).ID)
                 xmap = GameData.Maps(xdest)
                 LVI = New ListViewItem(CStr(xmap.GetStateColonNameID))
-                LVI.Tag = xdest
+                LVI.Tag = XX
                 ' Needed so the pool cell's own background colour shows; a pool value of 1 is
                 ' drawn PowderBlue.
                 LVI.UseItemStyleForSubItems = False
@@ -171,10 +171,11 @@ Public Class CustomRailServiceApplyForm
 
     Private Sub ListView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Lstv1.DoubleClick
         Dim xc As Integer = CInt(TrainInformationWindow.crsCarType.TypeID - 1)
-        If ixpool(xc, Lstv1.SelectedIndices(0)) = 1 Then
-            ixpool(xc, Lstv1.SelectedIndices(0)) = 0
+        Dim ix As Integer = CInt(Lstv1.SelectedItems(0).Tag)
+        If ixpool(xc, ix) = 1 Then
+            ixpool(xc, ix) = 0
         Else
-            ixpool(xc, Lstv1.SelectedIndices(0)) = 1
+            ixpool(xc, ix) = 1
         End If
         dispdata()
     End Sub
@@ -183,13 +184,12 @@ Public Class CustomRailServiceApplyForm
         If Me.Lstv1.SelectedIndices.Count = 0 Then Exit Sub
         Dim xc As Integer = CInt(TrainInformationWindow.crsCarType.TypeID - 1)
         Dim indx As Integer = -1
-        ' ToString wraps the item text, so the match below runs against the displayed yard name.
+        ' ToString wraps the item text.
         Dim str As String = Me.Lstv1.SelectedItems(0).ToString()
 
-        ' The first entry whose yard number appears anywhere in that text wins, so among several
-        ' entries for one yard the earliest in the file is used.
+        ' The entry whose index was stored in the item's Tag when the list was built is used.
         For xx As Integer = 0 To iynl(xc) - 1
-            If str.Contains(iyardnload(xc, xx).ToString()) Then
+            If xx = CInt(Me.Lstv1.SelectedItems(0).Tag) Then
                 indx = xx
                 Exit For
             End If
