@@ -299,6 +299,7 @@ Public Class CustomRailServiceSetupForm
             Dim lvi As New ListViewItem(GameData.Maps(GameData.MapIndexToID(MapIndex)).GetStateColonNameID)
             ' The fourth, zero-width column holds the map index and is the sort key.
             lvi.Tag = MapIndex
+            lvi.Name = ipointer.ToString
             lvi.UseItemStyleForSubItems = False
             lvi.BackColor = backColor
             Dim poolColor As Color
@@ -350,15 +351,16 @@ Public Class CustomRailServiceSetupForm
     Private Sub CRSListView_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CRSListView.DoubleClick
         Dim iCarTypeId As Integer = currentCarType.TypeID
         ' Double-clicking a red entry restores it. On an active entry it toggles the pool flag
-        ' between 1 and 0. The selected row index is used directly as the entry index in the
-        ' arrays.
-        If (currentSelectionYardIDs(iCarTypeId - 1, CRSListView.SelectedIndices(0)) < 0) Then
-            currentSelectionYardIDs(iCarTypeId - 1, CRSListView.SelectedIndices(0)) = -1 * currentSelectionYardIDs(iCarTypeId - 1, CRSListView.SelectedIndices(0))
+        ' between 1 and 0. The entry index in the arrays is taken from the selected item's Name.
+        Dim iEntry As Integer = CInt(CRSListView.SelectedItems(0).Name)
+        If (currentSelectionYardIDs(iCarTypeId - 1, iEntry) < 0) Then
+            currentSelectionYardIDs(iCarTypeId - 1, iEntry) = -1 * currentSelectionYardIDs(iCarTypeId - 1, iEntry)
+            icnt(iCarTypeId - 1) += 1
         Else
-            If currentSelectionPoolFlag(iCarTypeId - 1, CRSListView.SelectedIndices(0)) = 1 Then
-                currentSelectionPoolFlag(iCarTypeId - 1, CRSListView.SelectedIndices(0)) = 0
+            If currentSelectionPoolFlag(iCarTypeId - 1, iEntry) = 1 Then
+                currentSelectionPoolFlag(iCarTypeId - 1, iEntry) = 0
             Else
-                currentSelectionPoolFlag(iCarTypeId - 1, CRSListView.SelectedIndices(0)) = 1
+                currentSelectionPoolFlag(iCarTypeId - 1, iEntry) = 1
             End If
         End If
         listvals()
@@ -368,8 +370,11 @@ Public Class CustomRailServiceSetupForm
         If CRSListView.SelectedIndices.Count <= 0 Then Exit Sub ' no entries selected / highlighted
         For i = 0 To CRSListView.SelectedIndices.Count - 1
             ' Negating marks the entry. Remove or Save drops it, and Undo restores it.
-            currentSelectionYardIDs(iCarTypeId - 1, CRSListView.SelectedIndices(i)) = -1 * currentSelectionYardIDs(iCarTypeId - 1, CRSListView.SelectedIndices(i))
-            icnt(iCarTypeId - 1) -= 1 ' resets count of potential number of entries including ignored entries
+            Dim iEntry As Integer = CInt(CRSListView.SelectedItems(i).Name)
+            If currentSelectionYardIDs(iCarTypeId - 1, iEntry) > 0 Then
+                currentSelectionYardIDs(iCarTypeId - 1, iEntry) = -1 * currentSelectionYardIDs(iCarTypeId - 1, iEntry)
+                icnt(iCarTypeId - 1) -= 1 ' resets count of potential number of entries including ignored entries
+            End If
         Next i
         listvals()
     End Sub
