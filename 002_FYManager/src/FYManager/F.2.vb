@@ -371,11 +371,10 @@ Partial Public Class F
             ' The client is only a reachability probe and is disposed right after the check.
             Using ftpClient As FtpClient = New FtpClient(ftpServerAddress, ftpServerCreds)
                 ftpClient.AutoConnect()
-                ' Only a timeout is turned into offline mode here. Any other exception leaves this
-                ' method.
+                ' Any failure to connect, including a timeout, is turned into offline mode here.
                 isOfflineMode = Not ftpClient.IsConnected
             End Using
-        Catch ex As TimeoutException
+        Catch ex As Exception
             isOfflineMode = True
         End Try
 
