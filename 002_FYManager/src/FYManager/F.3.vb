@@ -163,7 +163,7 @@ Partial Public Class F
             ' counter runs from 1 to inumcmaps, and title index counter - 1 matches slot counter.
             Do Until counter > inumcmaps
 
-                If dlFile.Name.StartsWith(connMapFilenames(connMapTitles(counter - 1))) Then
+                If Path.GetFileNameWithoutExtension(dlFile.Name) = connMapFilenames(connMapTitles(counter - 1)) Then
                     iconnfiles(counter) = 1
                     conndates(counter) = dlFile.LastWriteTime
                     ' Setting counter to the limit makes the increment below end the loop, so the
@@ -188,7 +188,7 @@ Partial Public Class F
             ' Unlike the local check, there is no early exit here. A later matching item
             ' overwrites an earlier one.
             For i As Integer = 1 To inumcmaps
-                If item.Name.StartsWith(connMapFilenames(connMapTitles(i - 1))) Then
+                If Path.GetFileNameWithoutExtension(item.Name) = connMapFilenames(connMapTitles(i - 1)) Then
                     ' Server times are converted to local time so they can be compared with the
                     ' local LastWriteTime values in conndates.
                     remotedate(i) = item.Modified.ToLocalTime()
@@ -348,9 +348,9 @@ Partial Public Class F
         For i As Integer = 1 To (YMLimits.Length - 1)
 
             smallnames = SplitString.SplitColon(YMLimits(i).Trim("?"))
-            strYMnames(i) = smallnames(0).Trim()
-            strYMPropname(i) = smallnames(1)
-            strYMemail(i) = smallnames(2)
+            strYMnames(i) = If(smallnames.Length > 0, smallnames(0).Trim(), "")
+            strYMPropname(i) = If(smallnames.Length > 1, smallnames(1), "")
+            strYMemail(i) = If(smallnames.Length > 2, smallnames(2), "")
 
             ' Flags start at the fourth field. They change the user's rights only on the line
             ' whose name matches the current username, and they are only ever set to True here.
@@ -587,6 +587,7 @@ Partial Public Class F
         Next
 
         'Code to resize the master yard master object block
+        inthomeYards = Array.FindLastIndex(StrYMaster, Function(s) s IsNot Nothing)
         ReDim Preserve StrYMaster(inthomeYards + 20)
 
 
