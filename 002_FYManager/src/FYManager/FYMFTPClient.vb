@@ -156,7 +156,7 @@ Public Class FYMFTPClient
             Catch ex As TimeoutException
                 LogError(localFilepath, remoteFilepath, "Upload Timeout", ex)
             Catch ex As FtpException
-                LogError(localFilepath, remoteFilepath, "Upload Exception", ex.InnerException)
+                LogError(localFilepath, remoteFilepath, "Upload Exception", If(ex.InnerException, ex))
             Catch ex As Exception
                 LogError(localFilepath, remoteFilepath, "Unknown Upload Exception", ex)
             End Try
@@ -171,7 +171,7 @@ Public Class FYMFTPClient
                 Catch ex As TimeoutException
                     LogError(localFilepath, remoteFilepath, "Failed Upload Timeout", ex)
                 Catch ex As FtpException
-                    LogError(localFilepath, remoteFilepath, "Failed Upload Exception", ex.InnerException)
+                    LogError(localFilepath, remoteFilepath, "Failed Upload Exception", If(ex.InnerException, ex))
                 Catch ex As Exception
                     LogError(localFilepath, remoteFilepath, "Unknown Upload Exception", ex)
                 End Try
@@ -211,7 +211,7 @@ Public Class FYMFTPClient
             Catch ex As TimeoutException
                 LogError(localFilename, remoteFilepath, "Download Timeout", ex)
             Catch ex As FtpException
-                LogError(localFilename, remoteFilepath, "Download Exception", ex.InnerException)
+                LogError(localFilename, remoteFilepath, "Download Exception", If(ex.InnerException, ex))
             Catch ex As Exception
                 LogError(localFilepath, remoteFilepath, "Unknown Download Exception", ex)
             End Try
@@ -243,7 +243,7 @@ Public Class FYMFTPClient
                 Catch ex As TimeoutException
                     LogError(localFilename, remoteFilepath, "Download Move Timeout", ex)
                 Catch ex As FtpException
-                    LogError(localFilename, remoteFilepath, "Download Move Exception", ex.InnerException)
+                    LogError(localFilename, remoteFilepath, "Download Move Exception", If(ex.InnerException, ex))
                 Catch ex As Exception
                     LogError(localFilepath, remoteFilepath, "Unknown Download Move Exception", ex)
                 End Try
@@ -254,12 +254,13 @@ Public Class FYMFTPClient
                     Try
                         If ftpClient.FileExists(remoteFilepath) Then
                             File.Delete(localFilepath)
+                            Return False
                         End If
                     Catch ex As TimeoutException
                         LogError(localFilename, remoteFilepath, "Download Failed Delete Check Timeout", ex)
                         Return False
                     Catch ex As FtpException
-                        LogError(localFilename, remoteFilepath, "Download Failed Delete Check Exception", ex.InnerException)
+                        LogError(localFilename, remoteFilepath, "Download Failed Delete Check Exception", If(ex.InnerException, ex))
                         Return False
                     Catch ex As Exception
                         LogError(localFilepath, remoteFilepath, "Unknown Download Failed Delete Check Exception", ex)
@@ -292,7 +293,7 @@ Public Class FYMFTPClient
             Catch ex As TimeoutException
                 LogError(localFilepath, remoteFilepath, "Upload Timeout", ex)
             Catch ex As FtpException
-                LogError(localFilepath, remoteFilepath, "Upload Exception", ex.InnerException)
+                LogError(localFilepath, remoteFilepath, "Upload Exception", If(ex.InnerException, ex))
             Catch ex As Exception
                 LogError(localFilepath, remoteFilepath, "Unknown Upload Exception", ex)
             End Try
@@ -311,19 +312,19 @@ Public Class FYMFTPClient
             Catch ex As TimeoutException
                 LogError(localFilepath, remoteFilepath, "Download Timeout", ex)
             Catch ex As FtpException
-                LogError(localFilepath, remoteFilepath, "Download Exception", ex.InnerException)
+                LogError(localFilepath, remoteFilepath, "Download Exception", If(ex.InnerException, ex))
             Catch ex As Exception
                 LogError(localFilepath, remoteFilepath, "Unknown Download Exception", ex)
             End Try
 
-            If deleteRemoteFile Then
+            If deleteRemoteFile AndAlso downloadSuccess Then
                 Try
                     ftpClient.DeleteFile(remoteFilepath)
                     downloadSuccess = True
                 Catch ex As TimeoutException
                     LogError(localFilepath, remoteFilepath, "Download Delete Timeout", ex)
                 Catch ex As FtpException
-                    LogError(localFilepath, remoteFilepath, "Download Delete Exception", ex.InnerException)
+                    LogError(localFilepath, remoteFilepath, "Download Delete Exception", If(ex.InnerException, ex))
                 Catch ex As Exception
                     LogError(localFilepath, remoteFilepath, "Unknown Download Delete Exception", ex)
                 End Try
@@ -344,7 +345,7 @@ Public Class FYMFTPClient
             Catch ex As TimeoutException
                 LogError(fromRemoteFilepath, toRemoteFilepath, "Move Timeout", ex)
             Catch ex As FtpException
-                LogError(fromRemoteFilepath, toRemoteFilepath, "Move Exception", ex.InnerException)
+                LogError(fromRemoteFilepath, toRemoteFilepath, "Move Exception", If(ex.InnerException, ex))
             Catch ex As Exception
                 LogError(fromRemoteFilepath, toRemoteFilepath, "Unknown Move Exception", ex)
             End Try
@@ -364,7 +365,7 @@ Public Class FYMFTPClient
             Catch ex As TimeoutException
                 LogError("", remoteDirectoryPath, "Create Dir Timeout", ex)
             Catch ex As FtpException
-                LogError("", remoteDirectoryPath, "Create Dir Exception", ex.InnerException)
+                LogError("", remoteDirectoryPath, "Create Dir Exception", If(ex.InnerException, ex))
             Catch ex As Exception
                 LogError("", remoteDirectoryPath, "Create Dir Exception", ex)
             End Try
