@@ -344,9 +344,8 @@ Partial Public Class fymmapdraw
                     Dim isVehicleFront As Boolean = tsfront.Contains("*")
 
                     If isVehicleFront Then
-                        ' Queue.Contains compares whole remaining lines, so this looks for a line
-                        ' equal to "**" anywhere later in the file, not in this header.
-                        If rdstring.Contains("**") Then
+                        ' A "**" line right after this header turns front marking off.
+                        If rdstring.Peek() = "**" Then
                             bolMarkFront = False
                         Else
                             bolMarkFront = True
