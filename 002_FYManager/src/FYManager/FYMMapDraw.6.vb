@@ -254,7 +254,10 @@ Partial Public Class fymmapdraw
                 File.Move(strFile, yardWagFilepath)
             Catch eIO As IOException
                 F.logger.Log(Me, String.Format("Error saving .wag file:" & vbCrLf & "{0}", eIO.ToString()))
-                If fileSaveAttempt = attempts - 1 Then Throw                'Still haven't saved file by last attempt, so throw exception
+                If fileSaveAttempt = attempts - 1 Then                      'Still haven't saved file by last attempt, so throw exception
+                    RemoveGamePauseReason(GamePauseReasons.WagFileWrite)
+                    Throw
+                End If
                 ' The 50 ms pause gives another process time to release the file.
                 Threading.Thread.Sleep(50)
                 Continue For                                                'Try saving file again
@@ -448,6 +451,10 @@ Partial Public Class fymmapdraw
         font(6) = New Microsoft.DirectX.Direct3D.Font(graphicsdevice, textFont2)
         Dim HUDFont As Drawing.Font = New Drawing.Font("Courier New", 9.0, Drawing.FontStyle.Regular)
         font(7) = New Microsoft.DirectX.Direct3D.Font(graphicsdevice, HUDFont)
+
+        For Each gdiFont As Drawing.Font In {systemFont, gameFont, gameFont2, gameFont3, gameFont4, textFont, textFont2, HUDFont}
+            gdiFont.Dispose()
+        Next
 
         For Each thisFont As Microsoft.DirectX.Direct3D.Font In font
             ' Glyphs for character codes 0-255 are built now rather than on first draw.
