@@ -158,6 +158,7 @@ Partial Public Class fymmapdraw
                 Me.Cursor = Cursors.Hand
                 OriginSurface = graphicsdevice.CreateOffscreenPlainSurface(intmaxX, intmaxY, Format.A8R8G8B8, Pool.Scratch)
                 Try
+                Try
                     ' Pixels of exactly magenta are treated as a colour key and come out
                     ' transparent on the scratch surface.
                     SurfaceLoader.FromFile(OriginSurface, yardDataFilepath, Filter.None, Color.Magenta.ToArgb)
@@ -169,6 +170,7 @@ Partial Public Class fymmapdraw
                         "This is likely the result of an error when downloading the map. Please redownload the map (including image) and try opening again." & Environment.NewLine & _
                         "Close Map Window by clicking on 'Black X' in top right corner"
                     msg.ShowDialog(Me)
+                    Exit Sub
                 End Try
                 Me.Cursor = Cursors.WaitCursor
                 Dim iteration As Integer = 0
@@ -205,7 +207,7 @@ Partial Public Class fymmapdraw
                         Dim backgroundColor() As Byte = BitConverter.GetBytes(Me.backgroundColor.ToArgb)
                         Dim stm As GraphicsStream = Surf.LockRectangle(LockFlags.None)
                         stm.Seek(0, SeekOrigin.Begin)
-                        Dim arr(1024 * 1024 * 4) As Byte
+                        Dim arr(1024 * 1024 * 4 - 1) As Byte
                         For s As Integer = 0 To ((arr.Length \ 4) - 1)
                             Array.Copy(backgroundColor, 0, arr, s * 4, 4)
                         Next
@@ -221,14 +223,18 @@ Partial Public Class fymmapdraw
                         ' order: index = (row-1)*numTexCols + (col-1), the same order the cached
                         ' files are loaded in.
                         SurfaceLoader.Save(Path.Combine(YardTextureDirectory, CurrentMap.ID & "-NB" & maxDrawY.ToString & ".jpg"), ImageFileFormat.Jpg, Surf)
+                        Surf.Dispose()
+                        Surf = Nothing
                         maxDrawY += 1
                         iteration += 1
                         currentTexCol += 1
                     End While
                     currentTexRow += 1
                 End While
-                Surf.Dispose()
-                OriginSurface.Dispose()
+                Finally
+                    If Surf IsNot Nothing Then Surf.Dispose()
+                    OriginSurface.Dispose()
+                End Try
                 logger.Log(Me, "Image tiled")
             End If
         Catch ex As OutOfVideoMemoryException
@@ -295,15 +301,17 @@ Partial Public Class fymmapdraw
         ' Only a state flagged 1 in iconnfiles has a connection map to load. Any other value
         ' returns False and leaves the map disabled.
         If iconnfiles(stateID) <> 1 Then Return False
-        If Not IO.File.Exists(connMapPath) Then iconnfiles(stateID) = 0
+        If Not IO.File.Exists(connMapPath) Then iconnfiles(stateID) = 0 : Return False
         If Not IO.Directory.Exists(texConnMapsDirPath) Then IO.Directory.CreateDirectory(texConnMapsDirPath)
         Dim i As Integer
         Try
             ' GDI+ raises OutOfMemoryException for an unreadable or truncated image. The file is
             ' deleted and its flag cleared, so the next open reports it as unavailable instead of
             ' failing again.
-            iconnXlimit = Image.FromFile(connMapPath).Width
-            iconnYLimit = Image.FromFile(connMapPath).Height
+            Using connImage As Image = Image.FromFile(connMapPath)
+                iconnXlimit = connImage.Width
+                iconnYLimit = connImage.Height
+            End Using
         Catch ex As OutOfMemoryException
             IO.File.Delete(connMapPath)
             iconnfiles(stateID) = 0
@@ -335,6 +343,9 @@ Partial Public Class fymmapdraw
                 Next
             Catch ex As Exception
                 ' If any cached tile fails to load, all tiles are rebuilt from the source PNG.
+                For Each loadedTex As Texture In texconns
+                    If loadedTex IsNot Nothing Then loadedTex.Dispose()
+                Next
                 tilesExist = False
             End Try
         End If
@@ -360,6 +371,7 @@ Partial Public Class fymmapdraw
                 Dim Surfacey As Surface = Nothing
                 Me.Cursor = Cursors.Hand
                 OriginSurface = graphicsdevice.CreateOffscreenPlainSurface(iconnXlimit, iconnYLimit, Format.A8R8G8B8, Pool.Scratch)
+                Try
                 SurfaceLoader.FromFile(OriginSurface, connMapPath, Filter.None, Color.Magenta.ToArgb)
                 Me.Cursor = Cursors.WaitCursor
 
@@ -385,12 +397,16 @@ Partial Public Class fymmapdraw
                         Surfacey = texconns(iteration).GetSurfaceLevel(0)
                         SurfaceLoader.FromSurface(Surfacey, Rectangle.FromLTRB(0, 0, ((maxbX - 1) Mod TEXTURESIZE) + 1, ((maxbY - 1) Mod TEXTURESIZE) + 1), OriginSurface, Rectangle.FromLTRB(minbX, minbY, maxbX, maxbY), Filter.None, 0)
                         SurfaceLoader.Save(texConnMapsDirPath & connMapFilename & "-" & maxDraw.ToString & ".png", ImageFileFormat.Png, Surfacey)
+                        Surfacey.Dispose()
+                        Surfacey = Nothing
                         maxDraw += 1
                         iteration += 1
                     Next
                 Next
-                Surfacey.Dispose()
-                OriginSurface.Dispose()
+                Finally
+                    If Surfacey IsNot Nothing Then Surfacey.Dispose()
+                    OriginSurface.Dispose()
+                End Try
             Catch ex1 As Exception
                 Dim message As New ErrorText
                 errnum = 90969
