@@ -637,7 +637,7 @@ Partial Public Class fymmapdraw
                     Else
                         currentCar.SortID = matchingSortID
                     End If
-                    If calculateSortInfo Then
+                    If calculateSortInfo AndAlso currentCar.SortID >= 0 Then
                         ' Weight is integer-divided by 2000, so 130000 adds 65 and remainders are
                         ' dropped. The tables run from index 0 to 250.
                         iSortWt(currentCar.SortID) += currentCar.Weight \ 2000
