@@ -76,7 +76,7 @@ Public Class FileTransferManager
         result.success = ftpClient.UploadSingleFile(localFilepath, remoteFilepath)
         result.errorReports = ftpClient.GetErrorReports()
 
-        If deleteLocalFile Then
+        If deleteLocalFile AndAlso result.success Then
             IO.File.Delete(localFilepath)
         End If
 
