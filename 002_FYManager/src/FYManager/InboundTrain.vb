@@ -120,7 +120,7 @@ Module InGameMessages
         Dim xmlele_subject As Xml.XmlElement = doc.CreateElement("subject")
         xmlele_subject.AppendChild(doc.CreateTextNode(subject))
         Dim xmlele_date As Xml.XmlElement = doc.CreateElement("date")
-        xmlele_date.AppendChild(doc.CreateTextNode(nowutc.ToString(MESSAGE_DATE_FORMAT_STRING)))
+        xmlele_date.AppendChild(doc.CreateTextNode(nowutc.ToString(MESSAGE_DATE_FORMAT_STRING, Globalization.CultureInfo.InvariantCulture)))
         Dim xmlele_message As Xml.XmlElement = doc.CreateElement("messagetext")
         xmlele_message.AppendChild(doc.CreateTextNode(messageText))
         xmlele_root.AppendChild(xmlele_sender)
@@ -133,7 +133,9 @@ Module InGameMessages
     End Function
 
     Public Function MessageDataToXML(md As MessageData) As Xml.XmlDocument
-        Return MessageToXML(md.sender, md.recipient, md.subject, md.messageText)
+        Dim doc As Xml.XmlDocument = MessageToXML(md.sender, md.recipient, md.subject, md.messageText)
+        doc.SelectSingleNode("/fymmessage/date").InnerText = md.dateutc.ToString(MESSAGE_DATE_FORMAT_STRING, Globalization.CultureInfo.InvariantCulture)
+        Return doc
     End Function
 
     Private Function XMLToMessageData(doc As Xml.XmlDocument, filepath As String) As MessageData
@@ -216,8 +218,7 @@ Module InGameMessages
         End If
         Dim xmlfilepath As String = IO.Path.Combine(DummyFile.Directory.FullName, xmlfilename)
         sens.filepath = xmlfilepath
-        ' The saved date element is the conversion time, because MessageToXML stamps UtcNow. The
-        ' file name uses dateutc instead.
+        ' The saved date element and the file name both use dateutc.
         Dim doc As Xml.XmlDocument = MessageDataToXML(sens)
         ' Saving comes before deleting so a failed save leaves the original message in place.
         doc.Save(xmlfilepath)
