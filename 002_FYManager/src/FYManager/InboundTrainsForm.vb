@@ -192,6 +192,7 @@ Public Class InboundTrainsForm
         Dim numBadOrder As Integer = 0
 
         numLocalCars = 0
+        isCabooseLeading = False
 
         For Each v As Vehicle In selectedTrain
             i += 1
@@ -497,6 +498,7 @@ Public Class InboundTrainsForm
             Case Else
                 MessageBox.Show(loadtrainvalue.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
+                selectedTrain = Nothing
                 TrainNameTextBox.Text = ""
                 RouteListView.Items.Clear()
                 TrainDescTextBox.Text = ""
@@ -768,7 +770,7 @@ Public Class InboundTrainsForm
         selectedTrain.SetThrottleFromSpeed()
 
         Dim tf As TrainFilename = TrainFilename.FromFilepath(selectedInboundTrain.Filename)
-        If trainExit <> selectedInboundTrain.ExitNumber Then
+        If trainExit <> currentTrainOriginalExit Then
             ' Items are boxed Integers, so Contains compares by value.
             If Not ExitComboBox.Items.Contains(trainExit) Then
                 Using errtext = New ErrorText()
@@ -808,6 +810,7 @@ Public Class InboundTrainsForm
     ''' new name. Needs a loaded train and a selected entry.
     ''' </summary>
     Private Sub TrainNameTextBox_TextChanged(sender As Object, e As EventArgs) Handles TrainNameTextBox.TextChanged
+        If selectedTrain Is Nothing Then Return
         bolfirsttime = True
         selectedTrain.Name = TrainNameTextBox.Text
         ' Replaces the InboundTrain entry with a plain string.
