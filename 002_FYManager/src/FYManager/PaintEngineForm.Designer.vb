@@ -106,7 +106,7 @@ Partial Class PaintEngineForm
         Me.AcceptButton = Me.SaveButton
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.CancelButton = Me.CancelButton
+        MyBase.CancelButton = Me.CancelButton
         Me.ClientSize = New System.Drawing.Size(292, 236)
         Me.Controls.Add(Me.CancelButton)
         Me.Controls.Add(Me.SaveButton)
