@@ -139,6 +139,11 @@ Public Class PaintEngineForm
         iGraphics.DrawLine(ipen020c, 214 + ix, 128, 220 + ix, 128)
 
         'Dispose
+        ipenn.Dispose()
+        ipenng.Dispose()
+        ipenc.Dispose()
+        ipencc.Dispose()
+        ipen020c.Dispose()
         iGraphics.Dispose()
     End Sub
 
@@ -194,6 +199,13 @@ Public Class PaintEngineForm
 
         'Draw caboose cupola
         iGraphics.DrawLine(ipencc, leftCupola, ypos, rightCupola, ypos)
+
+        'Dispose
+        ipenn.Dispose()
+        ipenng.Dispose()
+        ipenc.Dispose()
+        ipencc.Dispose()
+        iGraphics.Dispose()
     End Sub
 
     Private Sub SetButtonColors()
@@ -203,10 +215,10 @@ Public Class PaintEngineForm
     End Sub
 
     Private Sub Redraw(sender As Object, e As PaintEventArgs) Handles Me.Paint
-        ' Only the first Paint event draws the preview. After that, it is redrawn only by the
-        ' livery and colour-button handlers.
+        ' Every Paint event draws the preview. The buttons are coloured only on the first one;
+        ' after that, the livery and colour-button handlers keep them up to date.
+        Draw()
         If ithistime = 0 Then
-            Draw()
             SetButtonColors()
             ithistime = 1
         End If
@@ -218,12 +230,18 @@ Public Class PaintEngineForm
             If IsCabooseMode Then
                 'Revert to the caboose's current colors
                 Dim selectedCaboose = GetSelectedCaboose()
+                If IsNothing(selectedCaboose) Then
+                    Return
+                End If
                 iwcolor(0) = selectedCaboose.BaseColor
                 iwcolor(1) = selectedCaboose.SecondColor
                 iwcolor(2) = Color.Gray
             Else
                 'Revert to the engine's current colors
                 Dim loco = GetSelectedLoco()
+                If IsNothing(loco) Then
+                    Return
+                End If
                 iwcolor(0) = loco.BaseColor
                 iwcolor(1) = loco.LongHoodColor
                 iwcolor(2) = loco.ShortHoodColor
@@ -281,14 +299,18 @@ Public Class PaintEngineForm
         If IsCabooseMode Then
             Dim selectedCaboose = GetSelectedCaboose()
             ' Change colours in the engine structure
-            selectedCaboose.BaseColor = iwcolor(0)
-            selectedCaboose.SecondColor = iwcolor(1)
+            If Not IsNothing(selectedCaboose) Then
+                selectedCaboose.BaseColor = iwcolor(0)
+                selectedCaboose.SecondColor = iwcolor(1)
+            End If
         Else
             Dim loco = GetSelectedLoco()
             ' Change colours in the engine structure
-            loco.BaseColor = iwcolor(0)
-            loco.LongHoodColor = iwcolor(1)
-            loco.ShortHoodColor = iwcolor(2)
+            If Not IsNothing(loco) Then
+                loco.BaseColor = iwcolor(0)
+                loco.LongHoodColor = iwcolor(1)
+                loco.ShortHoodColor = iwcolor(2)
+            End If
         End If
 
 
