@@ -28,7 +28,7 @@ Public Class SaveCarMarksForm
             Else
                 SetupCarMarksForm.strFiletoSave = TextBox1.Text
             End If
-            If SetupCarMarksForm.strFiletoSave.EndsWith(".CMF") Then
+            If SetupCarMarksForm.strFiletoSave.EndsWith(".CMF", StringComparison.OrdinalIgnoreCase) Then
                 'OK
             Else
                 SetupCarMarksForm.strFiletoSave += ".CMF"
@@ -78,7 +78,9 @@ Public Class SaveCarMarksForm
                 strfiles(i) = fri.Name
             End If
         Next
-        TextBox1.Text = F.defaultcarfiles(SetupCarMarksForm.icartype)
+        If SetupCarMarksForm.icartype > -1 Then
+            TextBox1.Text = F.defaultcarfiles(SetupCarMarksForm.icartype)
+        End If
     End Sub
 
     Private Sub ListView1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView1.Click
