@@ -62,8 +62,6 @@ Public Class SetCarMarksForm
 
                 If Not (strfilename Is Nothing) Then
 
-                    numCarMarkEntries = 0
-
                     strcartype = sr.ReadLine
                     If Not ((strcartype.StartsWith("Car")) Or (strcartype.StartsWith("Loco"))) Then Throw New ArgumentException("File not valid")
 
@@ -83,6 +81,8 @@ Public Class SetCarMarksForm
                         err2.ShowDialog(Me)
                         Exit Sub
                     End If
+
+                    numCarMarkEntries = 0
 
                     Do While sr.Peek > -1
 
@@ -162,7 +162,7 @@ Public Class SetCarMarksForm
     Private Sub CarMarkListView_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CarMarkListView.DoubleClick
 
         ' -1 means no ranges are loaded.
-        If (numCarMarkEntries = -1) Or (CarMarkListView.SelectedIndices(0) = -1) Then Exit Sub
+        If (numCarMarkEntries = -1) OrElse (CarMarkListView.SelectedIndices.Count = 0) Then Exit Sub
 
         Dim index As Integer = CarMarkListView.SelectedIndices(0)
 
@@ -228,14 +228,14 @@ Public Class SetCarMarksForm
             SelectedMarkListView.Items.Clear()
 
             ' Marks are laid out four per row across the four columns.
-            For itmp = 0 To TrainInformationWindow.numMarksToGenerate Step 4
+            For itmp = 0 To TrainInformationWindow.numMarksToGenerate - 1 Step 4
                 SelectedMarkItem = SelectedMarkListView.Items.Add(TrainInformationWindow.generatedReportingMarks(itmp))
                 With SelectedMarkItem
-                    If itmp + 1 <= TrainInformationWindow.numMarksToGenerate Then _
+                    If itmp + 1 < TrainInformationWindow.numMarksToGenerate Then _
                         .SubItems.Add(TrainInformationWindow.generatedReportingMarks(itmp + 1))
-                    If itmp + 2 <= TrainInformationWindow.numMarksToGenerate Then _
+                    If itmp + 2 < TrainInformationWindow.numMarksToGenerate Then _
                         .SubItems.Add(TrainInformationWindow.generatedReportingMarks(itmp + 2))
-                    If itmp + 3 <= TrainInformationWindow.numMarksToGenerate Then _
+                    If itmp + 3 < TrainInformationWindow.numMarksToGenerate Then _
                         .SubItems.Add(TrainInformationWindow.generatedReportingMarks(itmp + 3))
                 End With
             Next itmp
