@@ -113,6 +113,7 @@ Public Class SetDefaultLoadsForm
 
     Private Sub CarTypeListBox_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CarTypeListBox.SelectedIndexChanged
         AvailableLoadsListBox.Items.Clear()
+        If CarTypeListBox.SelectedIndex = -1 Then Return
         Dim selCarType As CarType = intcarlist(CarTypeListBox.SelectedIndex)
 
         carLoadLookup.Clear()
