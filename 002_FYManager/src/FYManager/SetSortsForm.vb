@@ -325,7 +325,7 @@ Public Class SetSortsForm
                 ElseIf (sortfilterdata(i) >= 1000 And sortfilterdata(i) < 10000) Then
                     ' Values 1000–9999 are map IDs, stored as they are by YardComboBox.
                     indexstring = indexstring + GameData.Maps(sortfilterdata(i)).GetStateColonNameID()
-                ElseIf (sortfilterdata(i) > 10000) Then
+                ElseIf (sortfilterdata(i) >= 10000) Then
                     ' Railroad-empty codes are railroad ID + 9999, written by the Empty button.
                     ' Example: railroad ID 3 is stored as 10002.
                     indexstring = indexstring + (String.Format("{0} and {1}", GameData.Railroads(sortfilterdata(i) - 9999).Name, "Empty"))
