@@ -91,7 +91,10 @@ Public Class SortFilterManager
                     If ctid = 0 Then
                         ct = Nothing
                     Else
-                        If Not GameData.CarTypes.ContainsKey(ctid) Then GoTo Machine_End
+                        If Not GameData.CarTypes.ContainsKey(ctid) Then
+                            j += 2
+                            Continue For
+                        End If
                         ct = GameData.CarTypes(ctid)
                     End If
                     j += 1
@@ -140,7 +143,7 @@ Public Class SortFilterManager
                     ElseIf val < 500 Then
                         ' 64 to 499 map to car type IDs 4 to 439, so 75 is type 15.
                         Dim ct As Integer = val - 60
-                        If Not GameData.CarTypes.ContainsKey(ct) Then GoTo Machine_End
+                        If Not GameData.CarTypes.ContainsKey(ct) Then Continue For
                         Dim filterCarType As CarType = GameData.CarTypes(ct)
                         If Not CarTypeFilters.ContainsKey(filterCarType) Then CarTypeFilters(filterCarType) = New List(Of SortFilter)
                         sf.carType = filterCarType
