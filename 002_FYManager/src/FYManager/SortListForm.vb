@@ -80,7 +80,7 @@ Public Class SortListForm
 
     Private Sub ListView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.DoubleClick
         ' icnt 4 means five sorts are already listed.
-        If icnt = 4 Then
+        If icnt = 4 AndAlso F.ShowSort(ListView1.SelectedIndices(0) + 1) = 0 Then
             MsgBox("You have already added the maximum number of sorts to display", MsgBoxStyle.MsgBoxSetForeground)
             Exit Sub
         End If
