@@ -75,6 +75,7 @@ Public Class SwitchedRoadForm
         ' Put back the switches a preview changed before a route is set.
         If isRouteCurrentlyDisplayed Then
             F_FYMMapDraw.RestoreSwitchStatesAfterDisplayRoad()
+            isRouteCurrentlyDisplayed = False
             F_FYMMapDraw.bolviewrou = False
             F_FYMMapDraw.displayedSwitchedRoadID = 0
         End If
@@ -158,7 +159,7 @@ Public Class SwitchedRoadForm
             Return
         End If
 
-        If (doMoveUp AndAlso roadID = 1) OrElse
+        If (doMoveUp AndAlso roadID = F_FYMMapDraw.switchedRoadEntries.Keys.Min) OrElse
            (Not doMoveUp And roadID = F_FYMMapDraw.switchedRoadEntries.Keys.Max) Then
             Return
         End If
@@ -211,6 +212,7 @@ Public Class SwitchedRoadForm
     Private Sub CloseButton_Click(sender As Object, e As EventArgs) Handles CloseButton.Click
         If isRouteCurrentlyDisplayed Then
             F_FYMMapDraw.RestoreSwitchStatesAfterDisplayRoad()
+            isRouteCurrentlyDisplayed = False
         End If
         F_FYMMapDraw.selectedSwitchedRoadID = 0
         F_FYMMapDraw.bolviewrou = False
@@ -224,6 +226,14 @@ Public Class SwitchedRoadForm
     ''' Also covers closing by the title bar, which skips CloseButton_Click.
     ''' </summary>
     Private Sub SwitchedRoadForm_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+        If isRouteCurrentlyDisplayed Then
+            F_FYMMapDraw.RestoreSwitchStatesAfterDisplayRoad()
+            isRouteCurrentlyDisplayed = False
+        End If
+        F_FYMMapDraw.selectedSwitchedRoadID = 0
+        F_FYMMapDraw.bolviewrou = False
+        F_FYMMapDraw.bolunithide = False
+        F_FYMMapDraw.bolsetrou = False
         F_FYMMapDraw.isSwitchedRoadFormOpen = False
     End Sub
 
