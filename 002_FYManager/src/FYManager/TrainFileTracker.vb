@@ -54,19 +54,19 @@ Public Class TrainFileTracker
         Dim reports As New List(Of String)(File.ReadAllLines(logFilePath))
         For Each report In reports
 
-            ' A filename containing a comma gives more than three fields, and that line is
-            ' skipped.
+            ' A filename may itself contain commas, so the activity and date are taken as the
+            ' last two fields and the rest form the filename.
             Dim split = report.Split(","c)
-            If split.Length <> 3 Then
+            If split.Length < 3 Then
                 Continue For
             End If
 
-            Dim filename = split(0)
+            Dim filename = String.Join(",", split, 0, split.Length - 2)
             ' An unknown activity name throws here, which is not caught, so the constructor fails.
-            Dim activity = CType([Enum].Parse(GetType(TrainFileActivity), split(1)), TrainFileActivity)
+            Dim activity = CType([Enum].Parse(GetType(TrainFileActivity), split(split.Length - 2)), TrainFileActivity)
             Dim datetime As DateTime
             Try
-                datetime = DateTime.ParseExact(split(2), DATE_TIME_FORMAT, CultureInfo.InvariantCulture)
+                datetime = DateTime.ParseExact(split(split.Length - 1), DATE_TIME_FORMAT, CultureInfo.InvariantCulture)
             Catch e As FormatException
                 ' Skip
                 Continue For
@@ -81,7 +81,7 @@ Public Class TrainFileTracker
         Dim listOfReports As New List(Of String)
         For Each item In Me.trainFileTrackerReports
             Dim activityValue = item.activity.ToString
-            Dim dateTimeValue = item.datetime.ToString(DATE_TIME_FORMAT)
+            Dim dateTimeValue = item.datetime.ToString(DATE_TIME_FORMAT, CultureInfo.InvariantCulture)
             Dim line = String.Format("{0},{1},{2}", item.filename, activityValue, dateTimeValue)
             listOfReports.Add(line)
         Next
