@@ -247,6 +247,16 @@ Partial Public Class TrainInformationWindow
 
     End Sub
 
+    Private destBoldFont As Font
+    Private destItalicFont As Font
+
+    Private Sub DisposeDestinationFonts(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        If destBoldFont IsNot Nothing Then destBoldFont.Dispose()
+        If destItalicFont IsNot Nothing Then destItalicFont.Dispose()
+        destBoldFont = Nothing
+        destItalicFont = Nothing
+    End Sub
+
     Private Sub PopulateListViewForCar(c As Car, lvi As ListViewItem, stradd As String)
 
         lvi.ForeColor = Color.Black
@@ -282,10 +292,12 @@ Partial Public Class TrainInformationWindow
         ' Add destination
         If c.IsDamaged Then
             ' Damaged cars show their destination text in bold.
-            Dim underlineFont As Font = New Font(Font, FontStyle.Bold)
+            If destBoldFont Is Nothing Then destBoldFont = New Font(Font, FontStyle.Bold)
+            Dim underlineFont As Font = destBoldFont
             lvi.SubItems.Add("Bad Order - To Repair Track", Color.Black, col1, underlineFont)
         ElseIf c.IsHomeForRepair Then
-            Dim italicsFont As Font = New Font(Font, FontStyle.Italic)
+            If destItalicFont Is Nothing Then destItalicFont = New Font(Font, FontStyle.Italic)
+            Dim italicsFont As Font = destItalicFont
             lvi.SubItems.Add(c.Destination.NameWithoutID, Color.Black, col1, italicsFont)
         Else
             lvi.SubItems.Add(c.Destination.NameWithoutID, Color.Black, col1, Font)
