@@ -65,6 +65,7 @@ Partial Public Class TrainInformationWindow
         If String.IsNullOrWhiteSpace(strNewName) Then Return
 
         Dim veh = GetFirstSelectedVehicle()
+        If IsNothing(veh) Then Return
         ' Only cars are checked. The mark needs 1 to 4 capital letters, one space, 1 to 6 digits,
         ' and optionally a space followed by any text. Locomotives and cabooses accept any
         ' non-blank name.
