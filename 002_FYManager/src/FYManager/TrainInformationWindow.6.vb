@@ -523,6 +523,7 @@ Partial Public Class TrainInformationWindow
         TrainDescTextBox.Text = Nothing
         ClearAllBlocks()
 
+        overwrittenTSARRoute = TrainInfoTrain.TSARRoute
         TrainInfoTrain.TSARRoute = Nothing
 
         ' Clearing a route enables Undo and disables Clear until Undo puts a route back.
