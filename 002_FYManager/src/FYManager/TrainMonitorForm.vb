@@ -177,7 +177,7 @@ Public Class TrainMonitorForm
             ' The title shows how many trains passed the filters against the total read.
             Me.Text = "FYM Train Monitor    Date:" & strdate & "     Trains: " & ifcnt & " / " & CStr(tcnt)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "FYM Train Monitor")
         End Try
 
         ListView1.Visible = True
@@ -229,8 +229,8 @@ Public Class TrainMonitorForm
         Dim i1() As String
         Dim strdpl() As String
 
-        Dim fs As New IO.FileStream(F.GameDataPaths.GetTrainFilepath("MyTrains.apl"), IO.FileMode.Open, IO.FileAccess.Read)
-        Dim sr As New IO.StreamReader(fs)
+        Using fs As New IO.FileStream(F.GameDataPaths.GetTrainFilepath("MyTrains.apl"), IO.FileMode.Open, IO.FileAccess.Read)
+        Using sr As New IO.StreamReader(fs)
         ' File layout: a date line, a train count, then one line per train with "$"-separated
         ' fields: name, at map, from map, player, date, origin map, terminal map and status. The
         ' map fields are indexes into GameData.Maps.
@@ -248,8 +248,9 @@ Public Class TrainMonitorForm
         ReDim Preserve strterm(tcnt - 1)
         ReDim Preserve idate(tcnt - 1)
 
+        Dim iread As Integer = 0
         Try
-            ' A malformed line ends reading silently, and the remaining slots stay Nothing.
+            ' A malformed line ends reading, and the count is cut to the lines read.
             For i = 0 To tcnt - 1
                 strline = sr.ReadLine
                 strdpl = strline.Split("$")
@@ -267,11 +268,15 @@ Public Class TrainMonitorForm
                 strorigin(i) = strdpl(5)
                 strterm(i) = strdpl(6)
                 istatus(i) = strdpl(7)
+                iread = i + 1
             Next i
         Catch ex As Exception
+            tcnt = iread
         End Try
 
         sr.Close()
+        End Using
+        End Using
     End Sub
 
     Private Sub ListView1_ColumnClick(ByVal sender As Object, _
@@ -404,6 +409,7 @@ Public Class TrainMonitorForm
         End If
 
         strRR = TextBox1.Text
+        boldispmine = False
         iflag = 1
         opdata()
         Button6.Enabled = True
