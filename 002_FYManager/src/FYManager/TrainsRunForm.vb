@@ -165,17 +165,19 @@ Public Class TrainsRunForm
 
                 Dim entrySplit() As String = entry.DateString.Split("/")
                 Dim entryDate As Integer
-                ' The entry and both bounds pass their parts in the same order, so the three
-                ' integers compare alike.
-                FYMCommon.ConvertDate.ConvertDateToInteger(CInt(entrySplit(1)), CInt(entrySplit(0)), CInt(entrySplit(2)), entryDate)
-
                 Dim fromSplit() As String = fromDateSelection.Split("/")
                 Dim fromDate As Integer
-                FYMCommon.ConvertDate.ConvertDateToInteger(CInt(fromSplit(1)), CInt(fromSplit(0)), CInt(fromSplit(2)), fromDate)
-
                 Dim toSplit() As String = toDateSelection.Split("/")
                 Dim toDate As Integer
-                FYMCommon.ConvertDate.ConvertDateToInteger(CInt(toSplit(1)), CInt(toSplit(0)), CInt(toSplit(2)), toDate)
+                ' The entry and both bounds pass their parts in the same order, so the three
+                ' integers compare alike.
+                Try
+                    FYMCommon.ConvertDate.ConvertDateToInteger(CInt(entrySplit(1)), CInt(entrySplit(0)), CInt(entrySplit(2)), entryDate)
+                    FYMCommon.ConvertDate.ConvertDateToInteger(CInt(fromSplit(1)), CInt(fromSplit(0)), CInt(fromSplit(2)), fromDate)
+                    FYMCommon.ConvertDate.ConvertDateToInteger(CInt(toSplit(1)), CInt(toSplit(0)), CInt(toSplit(2)), toDate)
+                Catch ex As Exception
+                    Continue For
+                End Try
 
                 ' Both ends of the range are inclusive.
                 If entryDate < fromDate Or entryDate > toDate Then
@@ -423,6 +425,8 @@ Public Class TrainsRunForm
             If ToDateComboBox.SelectedIndex > 0 Then
                 If FromDateComboBox.SelectedIndex > ToDateComboBox.SelectedIndex Then
                     ToDateComboBox.SelectedIndex = 0
+                    toDateSelection = "<Any>"
+                    PopulateListView()
                 End If
             End If
             ignoreDateSelectionChanges = False
@@ -440,8 +444,10 @@ Public Class TrainsRunForm
             ignoreDateSelectionChanges = True
             PickDateComboBox.SelectedIndex = 0
             ' Likewise, a From date later than the new To date is cleared.
-            If FromDateComboBox.SelectedIndex > ToDateComboBox.SelectedIndex Then
+            If ToDateComboBox.SelectedIndex > 0 AndAlso FromDateComboBox.SelectedIndex > ToDateComboBox.SelectedIndex Then
                 FromDateComboBox.SelectedIndex = 0
+                fromDateSelection = "<Any>"
+                PopulateListView()
             End If
             ignoreDateSelectionChanges = False
         End If
