@@ -123,6 +123,7 @@ Public Class WagRestoreFromServerForm
                 F.errnum = 59003
                 F.errtext = "Unable to connect to Maps & Trains Server"
                 errMsg.ShowDialog(Me)
+                ServerWagsListView.Visible = True
                 Exit Sub
             End If
 
@@ -235,6 +236,7 @@ Public Class WagRestoreFromServerForm
                 Dim fileName = serverFileName.Replace("-" & GameData.Options.Option("Username"), "") 'here the name looks like 8707.wag.zip
                 Dim filePath = Path.Combine(F.GameDataPaths.YardsDirPath, fileName)
                 If My.Computer.FileSystem.FileExists(filePath) Then
+                    If My.Computer.FileSystem.FileExists(filePath & ".bak") Then File.Delete(filePath & ".bak")
                     FileSystem.Rename(filePath, filePath & ".bak")
                     bakFilesExist.Add(filePath)
                 End If
@@ -242,9 +244,11 @@ Public Class WagRestoreFromServerForm
                 If Not success Then
                     For Each existingFile In bakFilesExist
                         If My.Computer.FileSystem.FileExists(existingFile & ".bak") Then
+                            If My.Computer.FileSystem.FileExists(existingFile) Then File.Delete(existingFile)
                             FileSystem.Rename(existingFile & ".bak", existingFile)
                         End If
                     Next
+                    Exit For
                 Else
                     ' An archive is unpacked to the same path without ".zip", for example
                     ' 8707.wag.zip to 8707.wag. The archive is then deleted.
