@@ -60,6 +60,8 @@ Public Class YardStateCarColorsForm
                 id = CInt(fri.Name.Remove(4, 4))
             Catch icex As InvalidCastException
                 Continue For
+            Catch aoex As ArgumentOutOfRangeException
+                Continue For
             End Try
             ' Items.Count is read before the Add below, so it is the index this entry will take.
             If id = selectedMapID Then sel = SourceFileComboBox.Items.Count
