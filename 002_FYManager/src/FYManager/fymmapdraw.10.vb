@@ -191,7 +191,7 @@ Partial Public Class fymmapdraw
                     ' A TE of -1 means derive it from weight: tons * 0.3 * 2000, so 100 tons gives
                     ' 60,000 lbf. Changing FLASH_FEATURES_HALF_CYCLE changes this figure and the
                     ' flash timing together.
-                    slugWt = engtByWt * FLASH_FEATURES_HALF_CYCLE * 2000.0F
+                    slugWt += engtByWt * FLASH_FEATURES_HALF_CYCLE * 2000.0F
                 End If
                 ' for locomotives: reduce HP beyond 15 mph at the rate of 15% HP for each MPH (e.g. linear)
                 '                  this is heuristically determined by fit to measured speed versus time
@@ -591,6 +591,7 @@ Partial Public Class fymmapdraw
         End If
         iviewerr = 0
         SessionError.ShowDialog(Me)
+        SessionError.Dispose()
     End Sub
     Private Sub RotateTurntable(ByVal i As Int32)
 
