@@ -255,9 +255,9 @@ Partial Public Class fymmapdraw
                     End If
                 ElseIf CurrentFilterMode = MapFilterMode.OriginRailroad Then
                     If Veh.LastLoadLocation.IsAssigned AndAlso CarCar.IsLoaded Then
-                        mainColor = colorData.rrcolour(Veh.LastLoadLocation.Map.Railroad.ID - 1)
+                        mainColor = If(Veh.LastLoadLocation.Map.Railroad.ID = 0, Color.PeachPuff, colorData.rrcolour(Veh.LastLoadLocation.Map.Railroad.ID - 1))
                     ElseIf Veh.LastUnloadLocation.IsAssigned AndAlso Not CarCar.IsLoaded Then
-                        mainColor = colorData.rrcolour(Veh.LastUnloadLocation.Map.Railroad.ID - 1)
+                        mainColor = If(Veh.LastUnloadLocation.Map.Railroad.ID = 0, Color.PeachPuff, colorData.rrcolour(Veh.LastUnloadLocation.Map.Railroad.ID - 1))
                     Else
                         mainColor = Color.PeachPuff
                     End If
@@ -269,7 +269,7 @@ Partial Public Class fymmapdraw
                 ElseIf IsCustomFilterEnabled Then
                     If bolShowSpecificSorts Then ' If highlighting specific sorts and this sort enabled
                         ' A ShowSort value above 0 marks the sort as enabled for highlighting.
-                        If F.ShowSort(CarCar.SortID) > 0 Then
+                        If CarCar.SortID >= 0 AndAlso F.ShowSort(CarCar.SortID) > 0 Then
                             mainColor = customFilterConfig.GetFilterColor(CarCar.SortID)
                         Else
                             mainColor = Color.Black ' is not in enabled list. This should never happen...
