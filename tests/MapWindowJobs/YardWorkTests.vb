@@ -254,7 +254,6 @@ Public Class YardWorkTests
                 End If
             Next
             Assert.Equal("{ " & nick & " } OK hold XY2!", F.sTextMessage(0))
-            PressKey(map, Keys.Control Or Keys.C)
             Assert.False(F.boldispchat)
             map.Close()
         Finally

@@ -78,6 +78,7 @@ Partial Public Class fymmapdraw
             ElseIf e.KeyCode = Keys.Enter Then
                 'Send the contents of both strings terminating the chat input mode when you press Enter
                 F.chatClient.SendChatMessage(strxxx & strxxx1)
+                F.boldispchat = False
                 bolctrlpressed = True
                 F.bolwakeup = False
                 ' Both halves are cleared after sending so the next message starts empty. Ctrl+C
@@ -258,7 +259,7 @@ Partial Public Class fymmapdraw
                             If bolturntable And boltttogo(ittselect) Then
                                 ttangle(ittselect) = 0
                                 bolturntableactive(ittselect) = True
-                                If e.KeyCode = Keys.Scroll Then 'Controls rotation direction
+                                If e.KeyCode = Keys.Scroll Or e.KeyCode = Keys.OemPeriod Then 'Controls rotation direction
                                     bolclockwise(ittselect) = True
                                 Else
                                     bolclockwise(ittselect) = False
