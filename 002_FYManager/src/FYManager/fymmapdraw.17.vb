@@ -210,9 +210,9 @@ Partial Public Class fymmapdraw
     End Sub
 
     Public Sub SaveSwitchedRoads()
-        ' Every occurrence of "wag" in the full path is replaced, not only the one in the
-        ' extension.
-        Dim rteFileName As String = wagfilename.Replace("wag", "rou")
+        ' Every occurrence of "wag" in the file name is replaced, not only the one in the
+        ' extension. The folder part is kept as it is.
+        Dim rteFileName As String = Path.Combine(Path.GetDirectoryName(wagfilename), Path.GetFileName(wagfilename).Replace("wag", "rou"))
         Dim lines As New List(Of String)
         lines.Add("Switched Roads V1.1")
         ' The count line must equal the number of road lines written after it.
