@@ -196,10 +196,11 @@ Partial Public Class fymmapdraw
                 newTrain.Speed = 15.0F
                 newTrain.TargetSpeed = 15.0F
                 RemoveTrain(Trains(newTrain.ID), True, False, exitData, False, True)
-                Dim errForm As New ErrorText()
-                F.errnum = 99901
-                F.errtext = "This train is located on a track section that does not exist on this map, and has been removed to Exit 1"
-                errForm.ShowDialog(Me)
+                Using errForm As New ErrorText()
+                    F.errnum = 99901
+                    F.errtext = "This train is located on a track section that does not exist on this map, and has been removed to Exit 1"
+                    errForm.ShowDialog(Me)
+                End Using
             Else
                 numCarsDestinationReset = CheckCarDestinationsValid(newTrain)
                 If numCarsDestinationReset > 0 Then rCarDestinationsReset = 5.0F
@@ -449,7 +450,7 @@ Partial Public Class fymmapdraw
                         End If
                     Next
                 End If
-                If numDamaged > 0 Then
+                If numDamaged > 0 AndAlso lineIndex <= 10 Then
                     strtextop(lineIndex) = "This train contains " & numDamaged.ToString()
                     If numDamaged = 1 Then
                         strtextop(lineIndex) &= " B/O car."
@@ -487,7 +488,7 @@ Partial Public Class fymmapdraw
         Dim route As TSARRoute
         Dim actualYard, finalYard As MapData
         Dim isTerminating As Boolean
-        If Not strtrain.EndsWith("trn") Then
+        If Not strtrain.EndsWith("trn", StringComparison.OrdinalIgnoreCase) Then
             Return False
         Else
             route = trn.TSARRoute
