@@ -560,8 +560,8 @@ Partial Public Class fymmapdraw
 
         If F.boltrainin Then
             Dim isTrainTfffile As Boolean
-            ' EndsWith is case-sensitive here, so ".TRN" is not treated as a .trn file.
-            If (inboundTrainFilename.EndsWith(".trn")) Then
+            ' EndsWith ignores case here, so ".TRN" is also treated as a .trn file.
+            If (inboundTrainFilename.EndsWith(".trn", StringComparison.OrdinalIgnoreCase)) Then
                 isTrainTfffile = True
             Else
                 isTrainTfffile = False
@@ -681,6 +681,7 @@ Partial Public Class fymmapdraw
                 Me.Cursor = Cursors.WaitCursor
                 ' Draws the track (white)
                 DrawBallast(i, y, x)
+                If tempsurface IsNot Nothing Then tempsurface.Dispose()
                 tempsurface = backgroundTextures(i).GetSurfaceLevel(0)
                 Me.Cursor = Cursors.Cross
                 i += 1
