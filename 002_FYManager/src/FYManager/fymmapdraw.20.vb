@@ -499,11 +499,11 @@ Partial Public Class fymmapdraw
         Dim dd2, dd3 As Single
         Dim d2 As Single
         Dim i1 As Integer
-        Dim i2 As Integer
+        Dim i2 As Single
         Dim placeCarModifier As Integer
         Dim actualArticCount As Integer
 
-        actualArticCount = Math.Min(2, articCount)
+        actualArticCount = Math.Max(Math.Min(2, articCount), articCount - 1)
 
         z = 0
         icar = iSidingTrackSectionsArray(tsIndex)
@@ -513,7 +513,7 @@ Partial Public Class fymmapdraw
         Dim ts As FYMCommon.TrackSection = trackSections(icar)
         Dim sidingNumber = Me.tsSidingNumbers(ts)
 
-        ' Every exit after this point except the bolCont exit removes this pause reason.
+        ' Every exit after this point removes this pause reason.
         Me.AddGamePauseReason(GamePauseReasons.TrainEnteringMap)
 
         itcs = ts.SectionTypeMask
@@ -744,7 +744,6 @@ Partial Public Class fymmapdraw
                                 tsdir1(ilast1) = tsdir2(ilast1 - 1)
                             Else
                                 z = 1
-                                ilast1 -= 1
                             End If
                             i1 = 1
                         End If
@@ -844,7 +843,10 @@ Partial Public Class fymmapdraw
 
             ' A False bolCont from mark assignment abandons creation before any car or train file
             ' is made.
-            If Not bolCont Then Exit Sub
+            If Not bolCont Then
+                Me.RemoveGamePauseReason(GamePauseReasons.TrainEnteringMap)
+                Exit Sub
+            End If
             ic_last = Nothing
             For icar = 0 To ilast1
                 Dim ic2 As New FYMCommon.Car
