@@ -597,6 +597,7 @@ Partial Public Class fymmapdraw
 
         If Not existingMaps.Contains(1000) Then
             Dim defaultFilter = New IMAutorackRRFilterEntry With {.Map = GameData.Maps(1000), .Color = Color.White, .TrainName = "X", .Description = "Unassigned"}
+            [out](1000) = defaultFilter
         End If
 
         ' if there are maps in expectedMapIDs that do not exist, populate colour array
@@ -670,6 +671,7 @@ Partial Public Class fymmapdraw
                 Dim carTypeInt As Integer = CInt(split(1))
                 Dim loadNumber As Integer = CInt(split(2))
 
+                If Not GameData.CarTypes.ContainsKey(carTypeInt) Then Continue For
                 Dim carType As CarType = GameData.CarTypes(carTypeInt)
                 'get siding at which the car/load container type can load/unload
                 Dim boFoundSidingNumber As Boolean = False
