@@ -139,7 +139,7 @@ Partial Public Class fymmapdraw
 
         Dim errorText As String = Nothing
         ' A map in OwnAndChildMaps with no matching polygon makes the dictionary lookup throw. It
-        ' ends up in the catch, and bolabort keeps whatever value it had reached.
+        ' ends up in the catch, which sets bolabort to True.
         Try
             'now cross-check with actual true masks:
             For Each mapData In F.CurrentMap.OwnAndChildMaps
@@ -149,6 +149,7 @@ Partial Public Class fymmapdraw
                 errorText &= mapData.ID & ":" & loadMasks(mapData.ID) & ":" & unloadMasks(mapData.ID) & ":"
             Next
         Catch
+            bolabort = True
             MessageBox.Show("Map changes require downloading the new version.")
         End Try
     End Sub
@@ -353,7 +354,7 @@ Partial Public Class fymmapdraw
         'if the number is defined by the file itself, so that addons can implement more routes
         'if ever desirable.  I will implement a dictionary rather than an array for this reason
         'so there is no upper bound on the number of routes.
-        Dim routeFilenameA As String = wagfilename.Replace("wag", "rou")
+        Dim routeFilenameA As String = Path.Combine(Path.GetDirectoryName(wagfilename), Path.GetFileName(wagfilename).Replace("wag", "rou"))
         If Not File.Exists(routeFilenameA) Then
             haveDefinedSwitchedRoads = False
             Exit Sub
