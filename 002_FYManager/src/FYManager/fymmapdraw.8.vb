@@ -1086,7 +1086,7 @@ Partial Public Class fymmapdraw
                 End If
                 ' Counts down in timeStep units, and only while positive.
                 If currentVehicle.UncoupleTimeout > 0 Then
-                    currentVehicle.UncoupleTimeout -= timeStep
+                    currentVehicle.UncoupleTimeout = Math.Max(0.0, currentVehicle.UncoupleTimeout - timeStep)
                 End If
                 ' Graphics are refreshed only after both axles have moved. A vehicle that ends the
                 ' loop early skips this.
