@@ -112,7 +112,6 @@ Partial Public Class fymmapdraw
             boltrainin = True
             MapsAndTrainsWindow.runner = True
             MapsAndTrainsWindow.boldoallsub = True
-            itrnleft -= 1
             If boldispchat Then
                 boldispchat = False
                 bolresetchat = True
@@ -292,7 +291,11 @@ Partial Public Class fymmapdraw
         Dim fpath As String = Path.Combine(GameDataPaths.GetYardMonitorDirectory(CurrentMap.id),
                                            strmonth(DateTime.Now.Month - 1) & "-" &
                                            DateTime.Now.Year & ".stt")
-        If Not System.IO.File.Exists(fpath) Then Return
+        If Not System.IO.File.Exists(fpath) Then
+            itodaymon = DateTime.Now.Day
+            idaymon(itodaymon) = itodaymon
+            Return
+        End If
         Using fs As IO.FileStream = New IO.FileStream(fpath, IO.FileMode.Open)
             Using br As IO.BinaryReader = New IO.BinaryReader(fs)
                 Dim byts(3) As Byte
@@ -333,8 +336,8 @@ Partial Public Class fymmapdraw
                 End If
             End Using
         End Using
-        ' This is only reached when the file exists; a missing file returns above before today's
-        ' index is set. Day numbers run 1 to 31, so slot 0 is never today's slot.
+        ' This is only reached when the file exists; a missing file sets today's index above and
+        ' returns. Day numbers run 1 to 31, so slot 0 is never today's slot.
         itodaymon = DateTime.Now.Day
         idaymon(itodaymon) = itodaymon
     End Sub
