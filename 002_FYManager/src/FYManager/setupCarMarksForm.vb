@@ -164,7 +164,7 @@ Public Class SetupCarMarksForm
 
     Private Sub SelectedCarMarksListView_DoubleClick(sender As Object, e As EventArgs) Handles SelectedCarMarksListView.DoubleClick
 
-        If (carMarksSelected.Count = 0) Or (SelectedCarMarksListView.SelectedIndices.Item(0) = -1) Then
+        If (carMarksSelected.Count = 0) OrElse (SelectedCarMarksListView.SelectedIndices.Count = 0) Then
             Exit Sub
         End If
         carMarksSelected.RemoveAt(SelectedCarMarksListView.SelectedIndices.Item(0))
@@ -279,7 +279,9 @@ Public Class SetupCarMarksForm
 
         End If
 
-        LoadAvailableCarMarks()
+        If icv > -1 Then
+            LoadAvailableCarMarks()
+        End If
         LoadSelectedCarMarks()
     End Sub
 End Class
