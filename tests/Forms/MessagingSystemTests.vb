@@ -22,4 +22,34 @@ Public Class MessagingSystemTests
         ' Fetching moves the mail off the server.
         Assert.Equal(0, MessagingSystemForm.FetchNewMessages())
     End Sub
+
+    <Fact>
+    Public Sub MailThatCannotBeSavedStaysOnTheServer()
+        Dim recipient As String = "Mail" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        StartUp("Sender")
+        F.isOfflineMode = False
+        F.fileTransferManager = New FileTransferManager(F.logger)
+        Assert.True(MessagingSystemForm.SendMessage(recipient, "Hump", "Two cuts for track 3"))
+
+        StartUp(recipient)
+        F.isOfflineMode = False
+        F.fileTransferManager = New FileTransferManager(F.logger)
+        ' A folder under the mail's name stands where the fetched file would go.
+        Dim name As String = F.fileTransferManager.GetMessageListTask().fileList.Single(Function(item) item.Name.StartsWith(recipient.ToUpper() & "_")).Name
+        Directory.CreateDirectory(Path.Combine(MessagingSystemForm.MessagesDirPath, name))
+        Assert.Equal(0, MessagingSystemForm.FetchNewMessages())
+        Directory.Delete(Path.Combine(MessagingSystemForm.MessagesDirPath, name))
+        Assert.Equal(1, MessagingSystemForm.FetchNewMessages())
+    End Sub
+
+    <Fact>
+    Public Sub MailTheServerRefusesIsKept()
+        StartUp("Sender")
+        F.isOfflineMode = False
+        F.fileTransferManager = New FileTransferManager(F.logger)
+        Dim localPath As String = Path.Combine(MessagingSystemForm.MessagesDirPath, "Unsent.msg")
+        File.WriteAllText(localPath, "<message/>")
+        Assert.False(F.fileTransferManager.UploadSingleFileTask(localPath, "/NoSuchFolder/Unsent.msg", True).success)
+        Assert.True(File.Exists(localPath))
+    End Sub
 End Class
