@@ -201,6 +201,21 @@ Public Class FymfftpTests
     End Sub
 
     <Fact>
+    Public Sub LogonTimeIsTheUtcTimeOnATwelveHourClock()
+        Dim player As String = Unique("U")
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Assert.True(fymfftp.playerlogon(Db, "playerlogons", DbName, DbUser, DbPwd, 1, player))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Dim ldate As String = CStr(Scalar("SELECT ldate FROM playerlogons WHERE pname=@pname", "@pname", player))
+        Dim stored As DateTime = DateTime.ParseExact(ldate, "d-M-yyyy HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
+        Assert.True(Math.Abs((stored - DateTime.UtcNow).TotalMinutes) < 2)
+    End Sub
+
+    <Fact>
     Public Sub OptionIsOnOnlyForStatusOne()
         Dim onPlayer As String = Unique("O"), offPlayer As String = Unique("O")
         Scalar("INSERT INTO playeroptions (player, status) VALUES (@on, 1), (@off, 2)", "@on", onPlayer, "@off", offPlayer)
