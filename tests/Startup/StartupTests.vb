@@ -153,6 +153,20 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub PlayerLinesWithOnlyAUsernameAreRead()
+        Dim form As F = NewF("Solo")
+        Try
+            Dim names As String = Path.Combine(F.GameDataPaths.INIDirPath, "FYMYMNames.txt")
+            File.WriteAllText(names, "FYM player names" & vbCrLf & "Solo" & vbCrLf)
+            FYMLib.Zip(names, Path.Combine(F.GameDataPaths.INIDirPath, "FYMYMNames.zip"))
+            GetType(F).GetMethod("ReadYMNames", Flags).Invoke(form, {False})
+            Assert.Equal({"Solo", ""}, {F.strYMnames(1), F.strYMnames(2)})
+        Finally
+            form.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub NewerServerFileReplacesTheLocalOneKeepingABackup()
         Dim dataDir As String = TempDir("fymdata-")
         Dim header As String = Path.Combine(dataDir, "INI", "FYMHeader.ini")
