@@ -167,6 +167,25 @@ Public Class MapsAndTrainsWindowTests
     End Sub
 
     <Fact>
+    Public Sub ANegativeNumberOfCarsIsRefusedAndNoTrainIsSaved()
+        StartUp()
+        F.defaultcarfiles = New String(256) {}
+        Using window As MapsAndTrainsWindow = OpenWindow()
+            Find(Of ListBox)(window, "MapsListBox").SelectedIndex = GameData.AssignedMaps.IndexOf(GameData.Maps(1003))
+            Dim refusal = WhenShown(Of ErrorText)(Sub(form) form.Close())
+            Dim timer = WhenShown(Of CreateTrainForm)(Sub(form)
+                                                         Find(Of TextBox)(form, "CarsNumberTextBox").Text = "-1"
+                                                         Click(form, "CreateTrainButton")
+                                                         form.Close()
+                                                     End Sub)
+            Click(window, "CreateTrainButton")
+            timer.Dispose()
+            refusal.Dispose()
+            Assert.False(MapsAndTrainsWindow.bolreply)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub TrainMonitorListsTheTrainsOfTheServersList()
         StartUp()
         Using window As MapsAndTrainsWindow = OpenWindow()
