@@ -410,6 +410,32 @@ Public Class TrainInfoTests
     End Sub
 
     <Fact>
+    Public Sub ACrsEntryBroughtBackByDoubleClickIsSavedWithTheOthers()
+        StartUp()
+        Dim setup As New CustomRailServiceSetupForm()
+        setup.Show()
+        Pick(setup, "SourceYardsComboBox", "1003")
+        Pick(setup, "CarTypesComboBox", "Covered Hopper")
+        Ctl(Of ComboBox)(setup, "CommoditiesComboBox").SelectedIndex = 1
+        Click(setup, "AddButton")
+        Click(setup, "AddButton")
+        Dim list As ListView = Ctl(Of ListView)(setup, "CRSListView")
+        list.Items(0).Selected = True
+        Click(setup, "DeleteButton")
+        list.Items(0).Selected = True
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {EventArgs.Empty})
+        Click(setup, "SaveButton")
+        setup.Close()
+        ' Opened again, the saved file gives back both entries.
+        setup = New CustomRailServiceSetupForm()
+        setup.Show()
+        Pick(setup, "SourceYardsComboBox", "1003")
+        Pick(setup, "CarTypesComboBox", "Covered Hopper")
+        Assert.Equal(2, Ctl(Of ListView)(setup, "CRSListView").Items.Count)
+        setup.Close()
+    End Sub
+
+    <Fact>
     Public Sub AMapNoteIsPutAtTheTopOfTheTrainsNotes()
         Dim map As fymmapdraw = Nothing
         Dim info = OpenTrainInfo(map)
