@@ -21,4 +21,25 @@ Public Class MapOpenCloseTests
         Assert.True(File.Exists(F.GameDataPaths.GetYardDataFilepath(1003, "wag")))
         Assert.False(MapsAndTrainsWindow.runner)
     End Sub
+
+    <Fact>
+    Public Sub AnStcRowForAnUnknownCarTypeIsSkipped()
+        StartUp()
+        File.WriteAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "stc"), {"V2", "1:9999:1"})
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 1)
+        Assert.Equal(1003, CInt(F.currentOpenMapID))
+        map.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AConnectionMapFlaggedButMissingIsLeftOff()
+        StartUp()
+        F.iconnfiles(GameData.Maps(1003).StateID) = 1
+        Dim map As fymmapdraw = OpenMap(1003)
+        RunFrames(map, 1)
+        Assert.True(CBool(Field(map, "bolconnmapdisable")))
+        Assert.Equal(0, F.iconnfiles(GameData.Maps(1003).StateID))
+        map.Close()
+    End Sub
 End Class

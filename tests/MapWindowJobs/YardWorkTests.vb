@@ -278,6 +278,26 @@ Public Class YardWorkTests
     End Sub
 
     <Fact>
+    Public Sub SortListShowsWhenNoCarMatchesASort()
+        StartUp()
+        ' The one display set turned off: the inbound train's cars match no sort.
+        File.WriteAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "swt"), {"HumpYard V2.0:1003:1:5"})
+        File.WriteAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "set"), {"HumpYard V2.0:1003:1", "1", "0:1:1:", "1:67:"})
+        Const inbound As String = "Y1003-01E01F003C0-001-Dispatcher.trn"
+        File.Copy(ShippedTrainFile(inbound), F.GameDataPaths.GetTrainFilepath(inbound))
+        Dim map As fymmapdraw = OpenMap(1003)
+        WhenShown(Of InboundTrainsForm)(Sub(form) Find(Of Button)(form, "RunButton").PerformClick())
+        PressKey(map, Keys.Control Or Keys.Z)
+        PressKey(map, Keys.Shift Or Keys.D3)
+        PressKey(map, Keys.Shift Or Keys.OemQuestion)
+        Assert.Equal(0, map.iSortCar.Sum())
+        ' The sort list's Show Only: the cars are drawn by their sorts as they come in.
+        map.bolShowSpecificSorts = True
+        RunFrames(map, 300, 5)
+        map.Close()
+    End Sub
+
+    <Fact>
     Public Sub SortNamedAndColouredIsSavedToTheSortFiles()
         StartUp()
         Dim map As fymmapdraw = OpenMap(1003)
