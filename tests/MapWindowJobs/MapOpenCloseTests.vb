@@ -42,4 +42,15 @@ Public Class MapOpenCloseTests
         Assert.Equal(0, F.iconnfiles(GameData.Maps(1003).StateID))
         map.Close()
     End Sub
+
+    <Fact>
+    Public Sub OpeningInANewMonthRecordsTheDayInItsNewDayFile()
+        StartUp()
+        OpenMap(1003).Close()
+        ' The month's day file is gone, as at the start of a new month; the wag stays.
+        Dim monitorDir As String = F.GameDataPaths.GetYardMonitorDirectory(1003)
+        File.Delete(Directory.GetFiles(monitorDir, "*.stt").Single())
+        OpenMap(1003).Close()
+        Assert.Equal(CStr(DateTime.Now.Day), YardMonitorForm.ReadDayFile(Directory.GetFiles(monitorDir, "*.stt").Single()).Single()(0))
+    End Sub
 End Class

@@ -22,8 +22,8 @@ Public Module MapWindowHarness
     ''' A fresh data folder holding the server's setup files and the yards of maps 1003 and 1004,
     ''' the world read from them, and the player, yardmaster of 1003 and 1004, offline.
     ''' </summary>
-    Public Sub StartUp(Optional player As String = "Tester")
-        Dim dataDir As String = Path.Combine(Path.GetTempPath(), "fymmap-" & Guid.NewGuid().ToString("N"))
+    Public Sub StartUp(Optional player As String = "Tester", Optional dataFolderPrefix As String = "fymmap-")
+        Dim dataDir As String = Path.Combine(Path.GetTempPath(), dataFolderPrefix & Guid.NewGuid().ToString("N"))
         F.GameDataPaths = New GameDataPaths(New DirectoryInfo(dataDir), New DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory))
         GameData.InitLogger(F.GameDataPaths.LogDirPath)
         F.logger = GameData.Logger

@@ -54,6 +54,28 @@ Public Class SpecialTrackTests
     End Sub
 
     <Fact>
+    Public Sub RoadrailersRefusedForWantOfCarMarksLeaveTheGameRunning()
+        StartUp("TestPlayer")
+        F.StrYMaster(1) = "TestPlayer"
+        ' The roadrailer type's car marks file lists no marks.
+        F.defaultcarfiles = New String(256) {}
+        F.defaultcarfiles(CInt(GameData.CarTypes(25).ParentTypeID)) = "NoMarks.CMF"
+        File.WriteAllText(Path.Combine(F.GameDataPaths.CarMarksDirPath, "NoMarks.CMF"), "Marks" & Environment.NewLine)
+        Dim map As fymmapdraw = OpenMap(1001)
+        RunFrames(map, 1)
+        WhenShown(Of CreateRoadrailersDialog)(Sub(dialog) DirectCast(dialog.Controls.Find("CreateButton", True).Single(), Button).PerformClick())
+        Dim refused As Integer = 0
+        WhenShown(Of ErrorText)(Sub(dialog)
+                                    refused = F.errnum
+                                    dialog.Close()
+                                End Sub)
+        ClickWorld(map, 500, 680)
+        Assert.Equal(65160, refused)
+        Assert.False(CBool(GetType(fymmapdraw).GetField("isGamePaused", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)))
+        map.Close()
+    End Sub
+
+    <Fact>
     Public Sub ALocoInAtTheExitIsTurnedOnTheTurntableAndDrivenBackOff()
         StartUp()
         ' The shipped train's locomotive alone (an SD40-2, 20.6 units between axles), in at the exit.

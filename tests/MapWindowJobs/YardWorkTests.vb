@@ -156,6 +156,20 @@ Public Class YardWorkTests
         Assert.False(sw.IsNormal)
         map.Close()
     End Sub
+    <Fact>
+    Public Sub SwitchedRoadsAreSavedAndReadBackInADataFolderNamedWithWag()
+        StartUp(dataFolderPrefix:="fymwag-")
+        Dim map As fymmapdraw = OpenMap(1003)
+        Dim sw As Switch = DirectCast(Field(map, "switches"), Dictionary(Of Integer, Switch)).Values.Single()
+        Dim roads = DirectCast(Field(map, "switchedRoadEntries"), Dictionary(Of Integer, SwitchedRoad))
+        roads(1) = New SwitchedRoad(1, "Main:Grain:1:" & sw.switchID & ":1")
+        map.SaveSwitchedRoads()
+        map.LoadSwitchedRoads()
+        Assert.Equal("Main:Grain:1:" & sw.switchID & ":1", File.ReadAllLines(F.GameDataPaths.GetYardDataFilepath(1003, "rou")).Last())
+        Assert.Single(roads)
+        map.Close()
+    End Sub
+
     ''' <summary>
     ''' Map 1003 open with the shipped inbound train entered through Ctrl+Z.
     ''' </summary>
