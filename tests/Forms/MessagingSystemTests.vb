@@ -52,4 +52,17 @@ Public Class MessagingSystemTests
         Assert.False(F.fileTransferManager.UploadSingleFileTask(localPath, "/NoSuchFolder/Unsent.msg", True).success)
         Assert.True(File.Exists(localPath))
     End Sub
+
+    <Fact>
+    Public Sub AnOldPlainTextMessageKeepsItsDateOnceConverted()
+        StartUp()
+        Dim plainPath As String = Path.Combine(MessagingSystemForm.MessagesDirPath, "TESTER-Bob.msg")
+        File.WriteAllText(plainPath, "Two cuts for track 3")
+        Dim written As New Date(2020, 3, 4, 5, 6, 7, DateTimeKind.Utc)
+        File.SetLastWriteTimeUtc(plainPath, written)
+        MessagingSystemForm.ReadMessages()
+        ' The second read is of the XML file the first one wrote.
+        Dim message As InGameMessages.MessageData = MessagingSystemForm.ReadMessages().Single()
+        Assert.Equal(written, message.dateutc)
+    End Sub
 End Class

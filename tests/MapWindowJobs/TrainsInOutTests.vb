@@ -118,6 +118,25 @@ Public Class TrainsInOutTests
     End Sub
 
     <Fact>
+    Public Sub AnExitPickedForAnInboundTrainRenamesItsFile()
+        StartUp()
+        ' A train made on this map may come in by any of its exits.
+        Dim trn As Train = LoadTrainFile.Load(ShippedTrainFile(Inbound), False, New GameTimer(), False, Nothing, Nothing).GetValue()
+        trn.FirstVehicle.History.Add(New VehicleHistoryEntry(GameData.Maps(1003), HistoryEntryType.Created, trn.Name, Date.Now, "Dispatcher", 1))
+        SaveTrainFile.SaveTrainToFile(trn, F.GameDataPaths.TrainsDirPath, TrainFilename.FromFilepath(Inbound), False, 1, F.versionString)
+        Dim map As fymmapdraw = OpenMap(1003)
+        WhenShown(Of InboundTrainsForm)(Sub(form)
+                                            Find(Of ComboBox)(form, "ExitComboBox").SelectedItem = 2
+                                            Find(Of Button)(form, "RunButton").PerformClick()
+                                        End Sub)
+        PressKey(map, Keys.Control Or Keys.Z)
+        Assert.Same(map.trackSections(map.mapExits(2).TrackSectionID), map.Trains.Values.Single().FirstVehicle.TS1)
+        ' The file run is named for the exit the train came in by.
+        Assert.True(File.Exists(F.GameDataPaths.GetTrainBackupFilepath(Inbound.Replace("-01E", "-02E"))))
+        map.Close()
+    End Sub
+
+    <Fact>
     Public Sub TrainReachingAnExitRidesOnToTheNextMap()
         StartUp()
         Dim map As fymmapdraw = OpenWithInbound(2)
