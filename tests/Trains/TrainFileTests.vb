@@ -219,6 +219,18 @@ Public Class TrainFileTests
     End Sub
 
     <Fact>
+    Public Sub TrackedFileNamedWithACommaIsReadBackFromTheLog()
+        Dim dir As String = TempDir()
+        Dim tracker As New FYManager.TrainFileTracker(dir)
+        tracker.SubmitReport(Path.Combine(dir, "Y1003-01E01F003C0-001-Smith, Jr.trn"), FYManager.TrainFileActivity.TrainRun)
+        Dim logged As String() = File.ReadAllLines(tracker.logFilePath)
+        ' Reloaded as after a restart and saved again, the entry is still there.
+        Dim reloaded As New FYManager.TrainFileTracker(dir)
+        reloaded.SaveLogs()
+        Assert.Equal(logged, File.ReadAllLines(reloaded.logFilePath))
+    End Sub
+
+    <Fact>
     Public Sub UniqueIDPlaceholderTakesTheFirstFreeNumber()
         LoadWorld()
         Dim dir As String = TempDir()
