@@ -286,6 +286,17 @@ Public Class TrainInfoTests
     End Sub
 
     <Fact>
+    Public Sub UndoPutsBackAClearedRoute()
+        Dim map As fymmapdraw = Nothing
+        Dim info = OpenTrainInfo(map)
+        Dim route As TSARRoute = TrainInformationWindow.TrainInfoTrain.TSARRoute
+        Assert.NotNull(route)
+        Click(info, "TSARClearButton")
+        Click(info, "TSARDataRecoveryUndoButton")
+        Assert.Same(route, TrainInformationWindow.TrainInfoTrain.TSARRoute)
+    End Sub
+
+    <Fact>
     Public Sub AnEditedBlockReachesTheMapTrain()
         Dim map As fymmapdraw = Nothing
         Dim info = OpenTrainInfo(map)
