@@ -423,6 +423,21 @@ Public Class TrainsInOutTests
     End Sub
 
     <Fact>
+    Public Sub AServerBackupRestoresAgainOverItsOwnBackupFiles()
+        StartUp("TestPlayer")
+        GoOnline()
+        F.StrYMaster = New String(10) {}
+        F.StrYMaster(1) = "TestPlayer"
+        Dim setPath As String = Path.Combine(F.GameDataPaths.YardsDirPath, "1001.set")
+        For restore As Integer = 1 To 2
+            ' A local file is put aside as 1001.set.bak, which the first restore leaves behind.
+            File.WriteAllText(setPath, "")
+            RestoreServerBackup("1001")
+        Next
+        Assert.Equal(File.ReadAllText(Path.Combine(ServerDir, "PlayerBackups", "YardBackups", "1001", "1001-TestPlayer.set")), File.ReadAllText(setPath))
+    End Sub
+
+    <Fact>
     Public Sub WagBackedUpToTheServerRestoresFromIt()
         StartUp()
         GoOnline()
