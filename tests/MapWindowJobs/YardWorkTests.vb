@@ -190,7 +190,7 @@ Public Class YardWorkTests
         Dim arrived As Train = map.SelectedTrain
         WhenShown(Of InMapListForm)(Sub(form)
                                          Dim rows As ListView = Find(Of ListView)(form, "TrainsListView")
-                                         Assert.Equal({"Q-LAKEPT-15", "1", "3", "25 mph"}, rows.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(si) si.Text))
+                                         Assert.Equal({"Q-LAKEPT-" & Date.Now.Day.ToString("00"), "1", "3", "25 mph"}, rows.Items(0).SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(si) si.Text))
                                          rows.Items(0).Selected = True
                                          Find(Of Button)(form, "SelectButton").PerformClick()
                                      End Sub)
