@@ -1,6 +1,6 @@
 Imports FYMCommon
 
-' The colour files as the main window writes them (F.3.vb UpdateColourFiles), read back by the map
+' The colour files as the main window writes them (F.SetupFiles.vb UpdateColourFiles), read back by the map
 ' window for one yard. GameDataPaths is shared state, so this runs in its collection.
 <Collection("GameDataPaths")>
 Public Class ColourTests

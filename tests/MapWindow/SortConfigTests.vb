@@ -1,7 +1,7 @@
 Imports FYMCommon
 
 ' Hump track and sort configurations saved and loaded back, starting from the files the map window
-' makes for a yard without a hump (fymmapdraw.4.vb CreateCustomFilterFilesNonHump).
+' makes for a yard without a hump (fymmapdraw.HumpAndSidingFiles.vb CreateCustomFilterFilesNonHump).
 Public Class SortConfigTests
 
     Private Shared Function NewYardDir() As String

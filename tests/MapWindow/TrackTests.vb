@@ -1,7 +1,7 @@
 Imports FYMCommon
 
 ' The yards shipped in 002_FYManager/server/MapFiles, read as the map window reads a .yrd file
-' (fymmapdraw.3.vb LoadYrdFile): header, MIM polygons up to "[Lines]", then LoadTrackData.
+' (fymmapdraw.YrdFile.vb LoadYrdFile): header, MIM polygons up to "[Lines]", then LoadTrackData.
 ' The masks are checked against the shipped maps in GameData, which is shared state.
 <Collection("GameData")>
 Public Class TrackTests

@@ -271,7 +271,7 @@ Public Class TrainInfoTests
         Dim map As fymmapdraw = Nothing
         Dim info = OpenTrainInfo(map)
         Dim route As TSARRoute = map.SelectedTrain.TSARRoute
-        ' The map keeps a backup of a train's name and route when it couples (fymmapdraw.8.vb).
+        ' The map keeps a backup of a train's name and route when it couples (fymmapdraw.MoveTrains.vb).
         F.tsarBackupEntries.Clear()
         Dim backup As New TSARBackupEntry(map.SelectedTrain)
         F.tsarBackupEntries(backup.id) = backup

@@ -1,7 +1,7 @@
 Namespace FYMCommon
 ''' <summary>
 ''' The program's shared routines. A module, so its members are called unqualified as well as
-''' through "FYMLib.". The members that read F's data are in FYMLib.2.vb.
+''' through "FYMLib.". The members that read F's data are in FYMLib.F.vb.
 ''' </summary>
 Public Module FYMLib
     Private Const OptionsFileName As String = "FYMOptions.zip"
