@@ -184,7 +184,7 @@ Public Class TrainFileTests
         Dim exits As New Dictionary(Of Integer, MapExit) From {{2, New MapExit(2, 7, 1003, 50, 10)}}
         Dim trackMissing As Boolean
 
-        Dim result = LoadTrainFile.kx(filepath, True, New GameTimer(), trackMissing, sections, exits)
+        Dim result = LoadTrainFile.Load(filepath, True, New GameTimer(), trackMissing, sections, exits)
 
         Dim trn As Train = result.GetValue()
         Assert.False(trackMissing)

@@ -65,14 +65,6 @@ Friend NotInheritable Class LoadTrainFile
     End Function
 
     ''' <summary>
-    ''' Load, for the map window.
-    ''' </summary>
-    Public Shared Function kx(ByVal filepath As String, ByVal placeOnMap As Boolean, ByVal timer As GameTimer, ByRef trackMissing As Boolean,
-                              ByVal trackSections As Dictionary(Of Integer, TrackSection), ByVal mapExits As Dictionary(Of Integer, MapExit)) As OptionalResult(Of Train)
-        Return Load(filepath, placeOnMap, timer, trackMissing, trackSections, mapExits)
-    End Function
-
-    ''' <summary>
     ''' Load, for the inbound trains list.
     ''' </summary>
     Public Shared Function LoadTrainAtLoadTrainScreen(ByVal filepath As String, ByVal placeOnMap As Boolean, ByVal timer As GameTimer, ByRef trackMissing As Boolean,

@@ -41,7 +41,7 @@ Partial Public Class fymmapdraw
             End Using
         Else
             itrnleft += 1
-            Dim loadResult As OptionalResult(Of Train) = LoadTrainFile.kx(trainFilepath, True, CType(GameActivityTimer, GameTimer), trackMissing, trackSections, mapExits)
+            Dim loadResult As OptionalResult(Of Train) = LoadTrainFile.Load(trainFilepath, True, CType(GameActivityTimer, GameTimer), trackMissing, trackSections, mapExits)
             Dim newTrain As Train
             If loadResult.State = OptionalState.HasValue Then
                 newTrain = loadResult.GetValue()
