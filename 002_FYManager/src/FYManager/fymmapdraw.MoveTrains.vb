@@ -971,12 +971,12 @@ Partial Public Class fymmapdraw
                             End If
                         Else
                             'We wrapped round, this is the end of the section. Snap the second axle to the nearer end of TS2.
-                            Dim cpoq, bb As Double
+                            Dim distToEnd2, distToEnd1 As Double
                             ' Example: an axle 1 unit from end 2 and 9 from end 1 snaps to end 2,
                             ' with the direction running from end 1 toward end 2.
-                            cpoq = Math.Sqrt(((currentVehicle.X2 - currentVehicle.TS2.X2) * (currentVehicle.X2 - currentVehicle.TS2.X2)) + ((currentVehicle.Y2 - currentVehicle.TS2.Y2) * (currentVehicle.Y2 - currentVehicle.TS2.Y2)))
-                            bb = Math.Sqrt(((currentVehicle.X2 - currentVehicle.TS2.X1) * (currentVehicle.X2 - currentVehicle.TS2.X1)) + ((currentVehicle.Y2 - currentVehicle.TS2.Y1) * (currentVehicle.Y2 - currentVehicle.TS2.Y1)))
-                            If cpoq < bb Then
+                            distToEnd2 = Math.Sqrt(((currentVehicle.X2 - currentVehicle.TS2.X2) * (currentVehicle.X2 - currentVehicle.TS2.X2)) + ((currentVehicle.Y2 - currentVehicle.TS2.Y2) * (currentVehicle.Y2 - currentVehicle.TS2.Y2)))
+                            distToEnd1 = Math.Sqrt(((currentVehicle.X2 - currentVehicle.TS2.X1) * (currentVehicle.X2 - currentVehicle.TS2.X1)) + ((currentVehicle.Y2 - currentVehicle.TS2.Y1) * (currentVehicle.Y2 - currentVehicle.TS2.Y1)))
+                            If distToEnd2 < distToEnd1 Then
                                 currentVehicle.X2 = currentVehicle.TS2.X2
                                 currentVehicle.Y2 = currentVehicle.TS2.Y2
                                 curX = currentVehicle.TS2.X2 - currentVehicle.TS2.X1
@@ -1227,39 +1227,39 @@ Partial Public Class fymmapdraw
                 End If
                 Dim dirmch As Boolean = False
 
-                ' haxc and hbxd are the section and direction of thisCar's touching axle; hbxexc
-                ' and hbxexd are those of nextCar, whose touching end is given by
-                ' pixelCollisionSectionIsSecondEnd.
-                Dim haxc As TrackSection
-                Dim hbxd As Boolean
+                ' thisAxleSection and thisAxleDirForward are the section and direction of thisCar's touching
+                ' axle; nextAxleSection and nextAxleDirForward are those of nextCar, whose touching end is
+                ' given by pixelCollisionSectionIsSecondEnd.
+                Dim thisAxleSection As TrackSection
+                Dim thisAxleDirForward As Boolean
                 If (juststartedcoupler) Then
-                    haxc = thisCarInPosition.TS2
-                    hbxd = thisCarInPosition.IsAxle2DirForward
+                    thisAxleSection = thisCarInPosition.TS2
+                    thisAxleDirForward = thisCarInPosition.IsAxle2DirForward
                 Else
-                    haxc = thisCarInPosition.TS1
-                    hbxd = thisCarInPosition.IsAxle1DirForward
+                    thisAxleSection = thisCarInPosition.TS1
+                    thisAxleDirForward = thisCarInPosition.IsAxle1DirForward
                 End If
-                Dim hbxexc As TrackSection
-                Dim hbxexd As Boolean
+                Dim nextAxleSection As TrackSection
+                Dim nextAxleDirForward As Boolean
                 If (pixelCollisionSectionIsSecondEnd) Then
-                    hbxexc = nextCarInPosition.TS2
-                    hbxexd = nextCarInPosition.IsAxle2DirForward
+                    nextAxleSection = nextCarInPosition.TS2
+                    nextAxleDirForward = nextCarInPosition.IsAxle2DirForward
                 Else
-                    hbxexc = nextCarInPosition.TS1
-                    hbxexd = nextCarInPosition.IsAxle1DirForward
+                    nextAxleSection = nextCarInPosition.TS1
+                    nextAxleDirForward = nextCarInPosition.IsAxle1DirForward
                 End If
 
                 ' Test for inverted directions
-                If (haxc Is hbxexc) Then
-                    If Not (hbxd = hbxexd) Then
+                If (thisAxleSection Is nextAxleSection) Then
+                    If Not (thisAxleDirForward = nextAxleDirForward) Then
                         ' We have an inverted coupling situation.
                         dirmch = True
                     End If
                 Else
-                    Dim isSectionsSimiliarlyDirectioned As Boolean = haxc.AreSectionsInSameDirection(hbxexc)
-                    If isSectionsSimiliarlyDirectioned AndAlso Not (hbxd = hbxexd) Then
+                    Dim isSectionsSimiliarlyDirectioned As Boolean = thisAxleSection.AreSectionsInSameDirection(nextAxleSection)
+                    If isSectionsSimiliarlyDirectioned AndAlso Not (thisAxleDirForward = nextAxleDirForward) Then
                         dirmch = True
-                    ElseIf Not isSectionsSimiliarlyDirectioned AndAlso (hbxd = hbxexd) Then
+                    ElseIf Not isSectionsSimiliarlyDirectioned AndAlso (thisAxleDirForward = nextAxleDirForward) Then
                         dirmch = True
                     End If
 
