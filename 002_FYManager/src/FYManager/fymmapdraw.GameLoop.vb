@@ -358,18 +358,18 @@ Partial Public Class fymmapdraw
         End If
 
         ipf = 0
-        Dim strxx As String = strxxx & pointer & strxxx1
-        If strxx <> Nothing Then
-            ipf = strxx.Length
+        Dim strChatLine As String = strChatBeforeCursor & pointer & strChatAfterCursor
+        If strChatLine <> Nothing Then
+            ipf = strChatLine.Length
         End If
 
         ' Text over 100 characters keeps only its last 99, so the end near the cursor stays
         ' visible. For example, 130 characters lose the first 31.
         If ipf > 100 Then
-            strxx = strxx.Remove(0, ipf - 99)
+            strChatLine = strChatLine.Remove(0, ipf - 99)
         End If
 
-        gameTextPainter.AddHUDText(strxx, font(7), System.Drawing.Color.Black, xchat + 12, ychat + 4, False)
+        gameTextPainter.AddHUDText(strChatLine, font(7), System.Drawing.Color.Black, xchat + 12, ychat + 4, False)
     End Sub
 
     Private Sub DrawLogOnPopup(ByVal graphicsElapsedTime As Double)

@@ -225,14 +225,14 @@ Partial Public Class fymmapdraw
     End Sub
 
     ''' <summary>
-    ''' While chat display is on, typed characters are appended to strxxx. A set bolctrlpressed
-    ''' swallows one key press and is then cleared.
+    ''' While chat display is on, typed characters are appended to strChatBeforeCursor. A set
+    ''' bolSkipNextKeyPress swallows one key press and is then cleared.
     ''' </summary>
     Private Sub MapdrawKeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
-        If F.boldispchat And Not bolctrlpressed Then
-            strxxx = strxxx & e.KeyChar
+        If F.boldispchat And Not bolSkipNextKeyPress Then
+            strChatBeforeCursor = strChatBeforeCursor & e.KeyChar
         Else
-            bolctrlpressed = False
+            bolSkipNextKeyPress = False
         End If
     End Sub
 
@@ -572,7 +572,7 @@ Partial Public Class fymmapdraw
                 F.boldispchat = True
                 F.bolresetchat = False
                 ' The first key press after the chat is reset is not added to the chat text.
-                bolctrlpressed = True
+                bolSkipNextKeyPress = True
             End If
             If Not bolrunner Then F.boltrainin = False
             sSpeedMult = 2
@@ -619,10 +619,10 @@ Partial Public Class fymmapdraw
                 bolabort = True
                 ' The train information window is closed before the error dialog opens.
                 If Me.isTrainInformationWindowOpen Then Me.F_TrainInformationWindow.Close()
-                Dim tingz As New ErrorText
+                Dim errWindow As New ErrorText
                 F.errnum = 9650
                 F.errtext = "Exit #" + exitID.ToString() + " is currently occupied." + Environment.NewLine + "Move cars off exit before re-running train."
-                tingz.ShowDialog(Me)
+                errWindow.ShowDialog(Me)
                 F.boltrainin = False
             End If
         Else
@@ -656,10 +656,10 @@ Partial Public Class fymmapdraw
                             TrackOccupiedXCoords.Add(track.X2)
                             TrackOccupiedYCoords.Add(track.Y2)
                             lastErrorSectionID = lineAxleID
-                            Dim tingz As New ErrorText
+                            Dim errWindow As New ErrorText
                             F.errnum = 9660
                             F.errtext = "Tracks are currently occupied." + Environment.NewLine + "Move cars off exit before re-running train."
-                            tingz.ShowDialog(Me)
+                            errWindow.ShowDialog(Me)
                         Else
                             ' Only a repeat of the section just recorded is skipped. A section
                             ' seen again after a different one is added a second time.

@@ -18,30 +18,31 @@ Partial Public Class fymmapdraw
             Dim iPosition As Integer = 0
             Dim iPosition1 As Integer = 0
 
-            ' strxxx holds the chat text before the cursor and strxxx1 the text after it.
+            ' strChatBeforeCursor holds the chat text before the cursor and strChatAfterCursor the
+            ' text after it.
             ' Comparing a String with Nothing in VB treats Nothing as "", so the length is read
             ' only for non-empty text and both positions stay 0 for Nothing or "".
-            If strxxx <> Nothing Then
-                iPosition = strxxx.Length
+            If strChatBeforeCursor <> Nothing Then
+                iPosition = strChatBeforeCursor.Length
             End If
 
-            If strxxx1 <> Nothing Then
-                iPosition1 = strxxx1.Length
+            If strChatAfterCursor <> Nothing Then
+                iPosition1 = strChatAfterCursor.Length
             End If
 
             If e.KeyCode = Keys.C AndAlso e.Control Then
                 'Close chat input when they press Control+C
                 F.boldispchat = False
-                bolctrlpressed = True
+                bolSkipNextKeyPress = True
             ElseIf e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back Then
                 'principally just looking at the boolean - causes the current character selected to be cleared, as per windows
                 If iPosition > 0 Then
                     ' Delete and Backspace both remove the last character before the cursor, and
                     ' nothing happens at position 0.
-                    strxxx = strxxx.Remove(iPosition - 1, 1)
+                    strChatBeforeCursor = strChatBeforeCursor.Remove(iPosition - 1, 1)
                 End If
 
-                If e.KeyCode = Keys.Back Then bolctrlpressed = True
+                If e.KeyCode = Keys.Back Then bolSkipNextKeyPress = True
             ElseIf e.KeyCode = Keys.Left Then
                 'Move the NEXT character across BEFORE the cursor
                 'Note that, although the cursor is in front of the character, when you press Backspace or Delete, they remove the character BEFORE the cursor,
@@ -52,39 +53,39 @@ Partial Public Class fymmapdraw
                 'If there is a character to move
                 If iPosition > 0 Then
                     'Move the character adjacent the cursor to the back of the first visible string
-                    strxxx1 = strxxx.Remove(0, iPosition - 1) & strxxx1
+                    strChatAfterCursor = strChatBeforeCursor.Remove(0, iPosition - 1) & strChatAfterCursor
                     'Delete the first string's final "character"
-                    strxxx = strxxx.Remove(iPosition - 1, 1)
+                    strChatBeforeCursor = strChatBeforeCursor.Remove(iPosition - 1, 1)
                 End If
             ElseIf e.KeyCode = Keys.Right Then
                 'Move the NEXT character across AFTER the cursor
                 'If there is a character to move
                 If iPosition1 > 0 Then
                     'move the first character of the second string to the end of the first
-                    strxxx = strxxx & strxxx1.Remove(1, iPosition1 - 1)
+                    strChatBeforeCursor = strChatBeforeCursor & strChatAfterCursor.Remove(1, iPosition1 - 1)
                     'And delete the character moved from the second string from that string
-                    strxxx1 = strxxx1.Remove(0, 1)
+                    strChatAfterCursor = strChatAfterCursor.Remove(0, 1)
                 End If
             ElseIf e.KeyCode = Keys.Home Then
                 'Move the cursor to the start - move the whole first string to the front of the second
-                strxxx1 = strxxx & strxxx1
+                strChatAfterCursor = strChatBeforeCursor & strChatAfterCursor
                 ' Setting a half to Nothing is the same as emptying it, because & treats Nothing
                 ' as "" when the halves are joined again.
-                strxxx = Nothing
+                strChatBeforeCursor = Nothing
             ElseIf e.KeyCode = Keys.End Then
                 'Move the cursor to the end - move the whole second string on to the end of the first string and clear that string
-                strxxx &= strxxx1
-                strxxx1 = Nothing
+                strChatBeforeCursor &= strChatAfterCursor
+                strChatAfterCursor = Nothing
             ElseIf e.KeyCode = Keys.Enter Then
                 'Send the contents of both strings terminating the chat input mode when you press Enter
-                F.chatClient.SendChatMessage(strxxx & strxxx1)
+                F.chatClient.SendChatMessage(strChatBeforeCursor & strChatAfterCursor)
                 F.boldispchat = False
-                bolctrlpressed = True
+                bolSkipNextKeyPress = True
                 F.bolwakeup = False
                 ' Both halves are cleared after sending so the next message starts empty. Ctrl+C
                 ' leaves the typed text in place.
-                strxxx = Nothing
-                strxxx1 = Nothing
+                strChatBeforeCursor = Nothing
+                strChatAfterCursor = Nothing
             End If
         Else
 
@@ -141,7 +142,7 @@ Partial Public Class fymmapdraw
                 ElseIf e.KeyCode = Keys.C AndAlso e.Control Then 'Open chat input
                     If F.isChatConnected Then
                         F.boldispchat = True
-                        bolctrlpressed = True
+                        bolSkipNextKeyPress = True
                     End If
                     ' Exit Sub runs even when chat isn't connected, so Ctrl+C never reaches the C
                     ' case.

@@ -295,9 +295,9 @@ Partial Public Class fymmapdraw
     Public boldispconns As Boolean
 
     Private xchat, ychat As Integer
-    Private strxxx As String
-    Private strxxx1 As String
-    Private bolctrlpressed As Boolean
+    Private strChatBeforeCursor As String
+    Private strChatAfterCursor As String
+    Private bolSkipNextKeyPress As Boolean
     Private ithisdate As Integer
     Private bolmaptext As Boolean
 
