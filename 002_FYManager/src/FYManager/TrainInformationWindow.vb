@@ -68,7 +68,7 @@ Partial Public Class TrainInformationWindow
     ''' Public and Shared, so any code can replace this array or change its elements. It is Nothing
     ''' until something assigns it, so check it before indexing or reading its Length.
     ''' </summary>
-    Public Shared vehicleArticIDs As Integer() 'see issue #277
+    Public Shared vehicleArticIDs As Integer()
 
 #End Region
 

@@ -582,7 +582,7 @@ Partial Public Class fymmapdraw
                     If Not trn.IsIMCrane Then
                         ' Every flagged train except an intermodal crane goes to the first free
                         ' exit at speed 15 to be saved; cranes are removed without exit data.
-                        Me.RemoveTrain(Me.Trains(trn.ID), True, False, trnExitData, False, False) 'We summarily dump cars on undefined routes to Exit 1 per #306
+                        Me.RemoveTrain(Me.Trains(trn.ID), True, False, trnExitData, False, False) 'We summarily dump cars on undefined routes to Exit 1
                         trainsDeleted += 1
                     Else
                         Me.RemoveTrain(Me.Trains(trn.ID), False, False, Nothing, False, False)
