@@ -74,8 +74,6 @@ End Enum
 ''' </summary>
 Public Class CarType
 
-    Public Const VEHICLE_KIND_CAR As String = "F"
-
     Public Property TypeID As CarTypeID
     Public Property ParentTypeID As CarTypeID
     ''' <summary>
@@ -94,7 +92,7 @@ Public Class CarType
     ''' <summary>
     ''' The vehicle letter of VehicleUtilities: F car, E locomotive, C caboose, I crane.
     ''' </summary>
-    Public Property VehicleKind As String = VEHICLE_KIND_CAR
+    Public Property VehicleKind As String = VehicleUtilities.VEHICLE_TYPE_FREIGHTCAR
     Public Property Behaviours As CarBehaviours
     Public Property IsCreateable As Boolean
     ''' <summary>
@@ -135,7 +133,7 @@ Public Class CarType
 
     Public ReadOnly Property IsPassengerOrFreightCar As Boolean
         Get
-            Return VehicleKind = VEHICLE_KIND_CAR
+            Return VehicleKind = VehicleUtilities.VEHICLE_TYPE_FREIGHTCAR
         End Get
     End Property
 

@@ -190,7 +190,7 @@ Friend NotInheritable Class LoadTrainFile
         Dim headingForward As Boolean = Not joinedAtA
         Dim distance As Single = sectionLength
         For Each v As Vehicle In trn
-            Dim rearDistance As Single = distance + Math.Max(v.Length, 1) * Vehicle.FEET_TO_MAP_UNITS
+            Dim rearDistance As Single = distance + Math.Max(v.Length, 1) * FEET_TO_METERS
             Dim frontX As Single = joinedX + alongX * distance, frontY As Single = joinedY + alongY * distance
             Dim rearX As Single = joinedX + alongX * rearDistance, rearY As Single = joinedY + alongY * rearDistance
             If v.IsReversedInTrain Then

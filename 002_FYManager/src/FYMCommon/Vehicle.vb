@@ -9,8 +9,6 @@ Namespace FYMCommon
 ''' </summary>
 Public MustInherit Class Vehicle
 
-    Public Const FEET_TO_MAP_UNITS As Single = 0.3048F
-
     Private Shared _nextVehicleID As Integer = 1
 
     ''' <summary>
