@@ -89,9 +89,9 @@ Public Class GameDataTests
         Assert.True(hiCube.IsChildCarType)
         Assert.Equal(GameData.CarTypes(4).BitMask, hiCube.ParentBitMask)
         Assert.Equal(16L, GameData.CarTypes(4).BitMask)
-        Assert.True(GameData.CarTypes(6).IsIMCar)
-        Assert.False(GameData.CarTypes(16).IsPassengerOrFreightCar)
-        Assert.Equal({1, 3, 5}, GameData.CarTypes(5).AllowedArticulation)
+        Assert.True(GameData.CarTypes(CType5.DoubleStack).IsIMCar)
+        Assert.False(GameData.CarTypes(VehicleUtilities.CAR_TYPE_ID_IMCRANE).IsPassengerOrFreightCar)
+        Assert.Equal({1, 3, 5}, GameData.CarTypes(CType5.SingleStack).AllowedArticulation)
         Assert.Equal(Drawing.Color.FromArgb(127, 0, 0), GameData.CarTypes(4).DefaultColor)
         Assert.Equal(10, GameData.ParentCarTypes.Count)
 
