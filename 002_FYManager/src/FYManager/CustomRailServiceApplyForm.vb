@@ -184,9 +184,6 @@ Public Class CustomRailServiceApplyForm
         If Me.Lstv1.SelectedIndices.Count = 0 Then Exit Sub
         Dim xc As Integer = CInt(TrainInformationWindow.crsCarType.TypeID - 1)
         Dim indx As Integer = -1
-        ' ToString wraps the item text.
-        Dim str As String = Me.Lstv1.SelectedItems(0).ToString()
-
         ' The entry whose index was stored in the item's Tag when the list was built is used.
         For xx As Integer = 0 To iynl(xc) - 1
             If xx = CInt(Me.Lstv1.SelectedItems(0).Tag) Then
