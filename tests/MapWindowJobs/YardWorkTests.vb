@@ -246,6 +246,36 @@ Public Class YardWorkTests
     End Sub
 
     <Fact>
+    Public Sub DetectorSetupKeepsAnOlderLinesRailroadAndEachMapsOwnLines()
+        StartUp()
+        For Each map As MapData In GameData.AllMaps
+            map.AllRailroads.Add(map.Railroad)
+        Next
+        ' Lakeview lists a second railroad, and its first exit's line, of an older version, holds
+        ' that one.
+        Dim lakeviewMap As MapData = GameData.Maps(1003)
+        Dim other As Railroad = GameData.RailroadsSorted.First(Function(rr) rr <> lakeviewMap.Railroad)
+        lakeviewMap.AllRailroads.Add(other)
+        Dim firstExit As Integer = lakeviewMap.Connections.First().FromExit
+        Dim detFile As String = Path.Combine(F.GameDataPaths.YardsDirPath, "1003det3.txt")
+        File.WriteAllLines(detFile, {"V2.0", firstExit & ":" & other.Name})
+        Dim setup As New HotboxSetupForm
+        setup.Show()
+        Dim maps As ListBox = Find(Of ListBox)(setup, "ListBox1")
+        Dim lakeview As Integer = maps.Items.Cast(Of Object).ToList().FindIndex(Function(item) item.ToString().Contains("1003"))
+        maps.SelectedIndex = lakeview
+        Assert.Equal(other.Name, Find(Of ListBox)(setup, "ListBox3").SelectedItem)
+        ' Saved with the default flags as fields of their own.
+        Find(Of Button)(setup, "Button4").PerformClick()
+        Assert.Equal({F.hbversion, firstExit & ":" & other.Name & ":1:0:0:0:1"}, File.ReadAllLines(detFile))
+        ' A map without a file of its own gets none of Lakeview's lines on Save.
+        maps.SelectedIndex = If(lakeview = 0, 1, 0)
+        Find(Of Button)(setup, "Button4").PerformClick()
+        Assert.Equal({detFile}, Directory.GetFiles(F.GameDataPaths.YardsDirPath, "*det3.txt"))
+        setup.Close()
+    End Sub
+
+    <Fact>
     Public Sub ChatLineTypedOnTheMapIsSentAndShown()
         StartUp()
         Dim nick As String = "yw" & Guid.NewGuid().ToString("N").Substring(0, 8)

@@ -47,8 +47,11 @@ Public Class HotboxSetupForm
     Private Sub readfile()
         ' Map IDs are looked up one-based, so list position 0 is map index 1.
         strfilepath = Path.Combine(GameDataPaths.YardsDirPath, GameData.MapIndexToID(ListBox1.SelectedIndex + 1) & "det3.txt")
-        ' With no saved file, only the repeat flag is set for every exit; nothing else is reset
-        ' here.
+        ' Each map starts from cleared per-exit state, so nothing of the map shown before is kept.
+        For Each perExit As Array In New Array() {irepeat, ispeed, itemp, ilength, isafe, strRRteams, stroutput}
+            Array.Clear(perExit, 0, perExit.Length)
+        Next
+        ' With no saved file, only the repeat flag is set for every exit.
         If File.Exists(strfilepath) = False Then
             For i As Int32 = 0 To 99
                 irepeat(i) = 1
@@ -87,7 +90,7 @@ Public Class HotboxSetupForm
                         itemp(iexitnum) = 0
                         ilength(iexitnum) = 0
                         isafe(iexitnum) = 1
-                        stroutput(iexitnum) = Line & "1:0:0:0:1"
+                        stroutput(iexitnum) = Line & ":1:0:0:0:1"
                     End If
                     If iexitnum > imax Then imax = iexitnum
                 End While
@@ -122,8 +125,9 @@ Public Class HotboxSetupForm
         ListBox3.Items.Clear()
         ListBox3.Items.AddRange(NextMap.AllRailroads.Select(Function(rr) rr.Name).ToArray)
         ' Throws if the map has no railroads. This raises ListBox3_SelectedIndexChanged, which
-        ' assigns the first railroad to the current exit.
-        ListBox3.SetSelected(0, True)
+        ' assigns the selected railroad to the current exit: the one it holds, or the first when it
+        ' holds none of the list.
+        ListBox3.SetSelected(Math.Max(0, NextMap.AllRailroads.FindIndex(Function(rr) rr.Name = strRRteams(iexitnum))), True)
     End Sub
 
     Private Sub ListBox2_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBox2.SelectedIndexChanged
