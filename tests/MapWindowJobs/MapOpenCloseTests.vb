@@ -16,10 +16,24 @@ Public Class MapOpenCloseTests
         Next
         Assert.NotEmpty(Directory.GetFiles(F.GameDataPaths.GetYardTextureDirFilepath(1003), "1003-NB*.jpg"))
 
+        Dim device As Microsoft.DirectX.Direct3D.Device = DirectCast(Field(map, "graphicsdevice"), Microsoft.DirectX.Direct3D.Device)
         map.Close()
+        ' Closing releases the map's graphics device.
+        Assert.True(device.Disposed)
         Assert.True(F.currentOpenMapID.IsNull)
         Assert.True(File.Exists(F.GameDataPaths.GetYardDataFilepath(1003, "wag")))
         Assert.False(MapsAndTrainsWindow.runner)
+    End Sub
+
+    <Fact>
+    Public Sub AMapWhoseImageCannotBeReadClosesAndReleasesItsDevice()
+        StartUp()
+        File.WriteAllBytes(F.GameDataPaths.GetYardDataFilepath(1003, "jpg"), {})
+        WhenShown(Of ErrorText)(Sub(box) box.Close())
+        Dim map As fymmapdraw = OpenMap(1003)
+        Dim device As Microsoft.DirectX.Direct3D.Device = DirectCast(Field(map, "graphicsdevice"), Microsoft.DirectX.Direct3D.Device)
+        map.Close()
+        Assert.True(device.Disposed)
     End Sub
 
     <Fact>

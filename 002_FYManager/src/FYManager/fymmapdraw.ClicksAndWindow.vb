@@ -774,7 +774,7 @@ Partial Public Class fymmapdraw
 
     Private Sub DisposeOfGraphics()
         ' Returns when there is no live device, so only one call per device does the work.
-        If Not isDeviceInitialised OrElse graphicsdevice Is Nothing Then Return
+        If graphicsdevice Is Nothing Then Return
 
         isDeviceInitialised = False 'render calls bomb during ClearGraphicsResources
         ' otherwise because they are called before the device can be re-loaded

@@ -63,7 +63,7 @@ Partial Public Class fymmapdraw
     Dim font() As Direct3D.Font
 
     'Main drawing variables
-    Dim backgroundTextures() As Direct3D.Texture
+    Dim backgroundTextures() As Direct3D.Texture = {}
     Dim texctrlpanel As Direct3D.Texture
     Dim texExitCtrl As Direct3D.Texture
     Dim texconns() As Direct3D.Texture = {}
