@@ -383,6 +383,21 @@ Public Class TrainsInOutTests
         Assert.Equal(File.ReadAllText(Path.Combine(F.GameDataPaths.YardsWagBackupDirPath, chosen)), File.ReadAllText(wagPath))
     End Sub
 
+    <Fact>
+    Public Sub FixingAWagWithoutTrainsTakesNoHeaderLineForAdditionalData()
+        StartUp()
+        OpenMap(1003).Close()
+        Dim summary As New List(Of String)
+        ClickMenu(Of WagRecoveryForm)(Function(main) main.Map_InMapData_RecoverLocalBackup_ToolStripMenuItem,
+                                      Sub(form)
+                                          Find(Of Button)(form, "FixFileButton").PerformClick()
+                                          summary.AddRange(Find(Of ListBox)(form, "ListBox2").Items.Cast(Of Object).Select(Function(item) item.ToString()))
+                                      End Sub)
+        Assert.Contains("Number of trains recovered ... 0", summary)
+        Assert.Contains("0 additional data lines written to", summary)
+        Assert.False(File.Exists(F.GameDataPaths.GetTrainFilepath("1003.txx")))
+    End Sub
+
     ''' <summary>
     ''' Online, with the player's map slots, as start-up leaves them for the server backup items.
     ''' </summary>

@@ -312,6 +312,9 @@ Public Class WagRecoveryForm
 
                 Dim strheader As String = "[TrainNumber=1]"
                 Dim linecount As Integer = 0
+                ' Until a complete record is found, x is the last header line, so no header line
+                ' is taken for additional data.
+                x = es - 1
 
                 If numtrains > 0 Then
                     Dim trainonmapreadpointer As Boolean
@@ -403,7 +406,7 @@ Public Class WagRecoveryForm
             IO.File.WriteAllLines(F.GameDataPaths.GetTrainFilepath(strfiles(0).Substring(0, 4) & ".txx"), strtemp)
         End If
 
-        Dim moredata As Integer = (et - (x + 1))
+        Dim moredata As Integer = (et - x)
         'data summary 
         IntegrityIssuesListBox.Items.Add(".")
         IntegrityIssuesListBox.Items.Add(moredata.ToString & " additional data lines written to")
